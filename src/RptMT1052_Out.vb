@@ -1445,10 +1445,12 @@ Public Class RptMT1052_Out
                             If .mintToTxtFlag = 1 Then
                                 lbl3Kara.Visible = True
                                 lbl3To.Visible = True
+                                lbl3To.Text = mudt検索項目Data(4).strTo
                             End If
                             lbl3.Visible = True
                             lbl3From.Visible = True
                             lbl3.Text = Replace(.mstrName, "*", "")
+                            lbl3From.Text = mudt検索項目Data(4).strFrom
                         End If
                     End With
                 Case 5

@@ -6,15 +6,6 @@ Imports clsCommDB.mclsCommDB
 Partial Public Class mFrmMT1052
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' C_得意先 is the screen item index for 得意先 but the parameter index used for 商品, and 得意先 filters
-    ''' through parameter 12.
-    ''' </summary>
-    Private Const C_得意先 As Integer = 10
-    Private Const C_担当者 As Integer = 11
-    Private Const C_レポート As Integer = 14
-    Private Const C_レジ As Integer = 15
-
     Private Sub subdtbDataTable_To_dtbKyaku(ByVal int期間 As Integer, ByVal intType As Integer, ByVal dROW As DataRow)
         ' The key order must match the primary key of gdtbKyaku, store first and area second, or
         ' Rows.Find throws or finds the wrong row.

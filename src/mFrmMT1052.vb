@@ -333,6 +333,7 @@ Partial Public Class mFrmMT1052
                 ' Slots 0 to 8 are filled above.
                 If Len(mXml画面定義.Xmlプリンター.Trim()) > 0 Then
                     .mcntHP_NAME(C_担当者) = mXml画面定義.Xmlプリンター
+                    gHandle = .mcntHP_lbl(C_担当者).Handle
                 End If
                 'ヘッダー名称、キャプション表示
 
