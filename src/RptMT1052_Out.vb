@@ -731,8 +731,6 @@ Public Class RptMT1052_Out
             Exit Sub
         End If
 
-        ' mRow_Main is kept in a field so that GrpFTENPO_Format can read TENPO from the most
-        ' recently fetched row.
         Me.mRow_Main = gdtbMain.Rows(mintI)
 
         Me.Fields("TITLE").Value = gHeaderTitle
@@ -1603,7 +1601,9 @@ Public Class RptMT1052_Out
         mdc会員数データ = 0
 
         '-------------------------------店舗小計----------------------------------------------------------------------
-        keyValue(0) = mRow_Main("TENPO")
+        ' The engine has already fetched the next store's row when the store ends, so the store is
+        ' taken from the footer's field values, which still hold the ending store.
+        keyValue(0) = CInt(Me.Fields("TENPO_KEY").Value)
         ' The store subtotal row in gdtbKyaku uses CHIKU 99999 as its district part of the key.
         ' Detail rows look up their real CHIKU, and this footer looks up only the 99999 row for
         ' the store.
@@ -1620,7 +1620,7 @@ Public Class RptMT1052_Out
         End If
 
 
-        keyValue(0) = mRow_Main("TENPO")
+        keyValue(0) = CInt(Me.Fields("TENPO_KEY").Value)
         keyValue(1) = 99999
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
@@ -1632,7 +1632,7 @@ Public Class RptMT1052_Out
         End If
 
 
-        keyValue(0) = mRow_Main("TENPO")
+        keyValue(0) = CInt(Me.Fields("TENPO_KEY").Value)
         keyValue(1) = 99999
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
@@ -1644,7 +1644,7 @@ Public Class RptMT1052_Out
         End If
 
 
-        keyValue(0) = mRow_Main("TENPO")
+        keyValue(0) = CInt(Me.Fields("TENPO_KEY").Value)
         keyValue(1) = 99999
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
@@ -1655,7 +1655,7 @@ Public Class RptMT1052_Out
             mdc会員数データ = mdc会員数データ + CDec(dr("M_KYAKU_8"))
         End If
 
-        keyValue(0) = mRow_Main("TENPO")
+        keyValue(0) = CInt(Me.Fields("TENPO_KEY").Value)
         keyValue(1) = 99999
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
@@ -1666,7 +1666,7 @@ Public Class RptMT1052_Out
             mdc会員数データ = mdc会員数データ + CDec(dr("M_KYAKU_7"))
         End If
 
-        keyValue(0) = mRow_Main("TENPO")
+        keyValue(0) = CInt(Me.Fields("TENPO_KEY").Value)
         keyValue(1) = 99999
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
@@ -1678,7 +1678,7 @@ Public Class RptMT1052_Out
         End If
 
 
-        keyValue(0) = mRow_Main("TENPO")
+        keyValue(0) = CInt(Me.Fields("TENPO_KEY").Value)
         keyValue(1) = 99999
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
@@ -1690,7 +1690,7 @@ Public Class RptMT1052_Out
         End If
 
 
-        keyValue(0) = mRow_Main("TENPO")
+        keyValue(0) = CInt(Me.Fields("TENPO_KEY").Value)
         keyValue(1) = 99999
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
@@ -1702,7 +1702,7 @@ Public Class RptMT1052_Out
         End If
 
 
-        keyValue(0) = mRow_Main("TENPO")
+        keyValue(0) = CInt(Me.Fields("TENPO_KEY").Value)
         keyValue(1) = 99999
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
@@ -1714,7 +1714,7 @@ Public Class RptMT1052_Out
         End If
 
 
-        keyValue(0) = mRow_Main("TENPO")
+        keyValue(0) = CInt(Me.Fields("TENPO_KEY").Value)
         keyValue(1) = 99999
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
@@ -1725,7 +1725,7 @@ Public Class RptMT1052_Out
             mdc会員数データ = mdc会員数データ + CDec(dr("M_KYAKU_2"))
         End If
 
-        keyValue(0) = mRow_Main("TENPO")
+        keyValue(0) = CInt(Me.Fields("TENPO_KEY").Value)
         keyValue(1) = 99999
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
@@ -1736,7 +1736,7 @@ Public Class RptMT1052_Out
             mdc会員数データ = mdc会員数データ + CDec(dr("M_KYAKU_1"))
         End If
 
-        keyValue(0) = mRow_Main("TENPO")
+        keyValue(0) = CInt(Me.Fields("TENPO_KEY").Value)
         keyValue(1) = 99999
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
