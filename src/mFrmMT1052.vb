@@ -435,6 +435,8 @@ Partial Public Class mFrmMT1052
             ' ShowDialog blocks until the print-range dialog closes. Closing this main form then
             ' ends Application.Run, and FormClosed saves the settings.
             .ShowDialog()
+            ' A disabled form ignores Close under Mono, so the form is enabled before it closes.
+            Me.Enabled = True
             Me.Close()
         End With
 

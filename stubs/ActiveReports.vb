@@ -127,7 +127,7 @@ Namespace DataDynamics.ActiveReports
             Return mFamily
         End Function
 
-        ''' <summary>Draws the page with k device units per inch (Graphics in pixel units).</summary>
+        ''' <summary>Draws the page with k page units per inch (fonts are sized in page units).</summary>
         Public Sub Draw(ByVal g As Graphics, ByVal k As Single)
             g.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
             For Each it In Items
@@ -135,7 +135,7 @@ Namespace DataDynamics.ActiveReports
                 Select Case it.Kind
                     Case 0
                         Dim key = (it.Size * k).ToString & it.Bold
-                        If Not mFonts.ContainsKey(key) Then mFonts(key) = New Font(FamilyName(), Math.Max(1, it.Size * k / 72), If(it.Bold, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Pixel)
+                        If Not mFonts.ContainsKey(key) Then mFonts(key) = New Font(FamilyName(), Math.Max(1, it.Size * k / 72), If(it.Bold, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.World)
                         Using sf As New StringFormat(StringFormatFlags.NoWrap) With {.Alignment = it.Align, .LineAlignment = StringAlignment.Center}, b As New SolidBrush(it.Color)
                             g.DrawString(it.Text, mFonts(key), b, r, sf)
                         End Using
@@ -198,6 +198,8 @@ Namespace DataDynamics.ActiveReports
         End Property
 
         Protected Overrides Sub OnBeginPrint(ByVal e As PrintEventArgs)
+            ' Mono's Unix printing takes the paper orientation from the default page settings only
+            DefaultPageSettings.Landscape = Doc.PageSize.Width > Doc.PageSize.Height
             mIdx = 0
             mLast = Doc.Pages.Count - 1
             If PrinterSettings.PrintRange = PrintRange.SomePages Then
@@ -215,8 +217,9 @@ Namespace DataDynamics.ActiveReports
 
         Protected Overrides Sub OnPrintPage(ByVal e As PrintPageEventArgs)
             MyBase.OnPrintPage(e)
-            e.Graphics.PageUnit = GraphicsUnit.Pixel
-            Doc.Pages(mIdx).Draw(e.Graphics, e.Graphics.DpiX)
+            ' In points: libgdiplus places printed text in points whatever the page unit
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            Doc.Pages(mIdx).Draw(e.Graphics, 72)
             mIdx += 1
             e.HasMorePages = mIdx <= mLast
         End Sub

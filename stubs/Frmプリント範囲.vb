@@ -190,6 +190,8 @@ Namespace Frmプリント範囲
                 If fncOn(i, 1) AndAlso (Not fncVal(i, 1, dblT) OrElse dblF > dblT) Then mblnERR_On = True
             Next
             RaiseEvent Frmプリント範囲_Out(n)
+            ' Mono without a window manager does not give the keyboard back after a dialog the key opened
+            If Not IsDisposed AndAlso Visible AndAlso ActiveControl IsNot Nothing Then ActiveControl.Focus()
         End Sub
 
         Public Sub subFkey_Function()

@@ -1,0 +1,284 @@
+Imports System.Text
+
+''' <summary>
+''' One test a job, run as the user runs it: the program starts, keys are pressed on its print-range
+''' screen and its dialogs are answered. Base date 2026/03/15 (closing day 31): months 2025/04 … 2026/03.
+''' </summary>
+Public Class JobTests
+
+    Friend Shared ReadOnly 画面定義 As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "INI", "MT1052_地区別売上報告書.xml")
+    Friend Shared ReadOnly 設定 As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "INI", "Setting.xml")
+    Friend Const C_LOG As String = "/tmp/MT1052/LOG"
+    Friend Const C_CSV As String = "/tmp/MT1052/CSV/地区別売上報告書_MT1052.csv"
+
+    ''' <summary>Sets the base month and date on the print-range screen.</summary>
+    Friend Shared Sub 基準(Optional ByVal strDate As String = "2026/03/15")
+        gFrmプリント範囲.txt年月From.Text = Left(strDate, 7)
+        gFrmプリント範囲.txt日付From.Text = strDate
+        gFrmプリント範囲.txt日付To.Text = strDate
+    End Sub
+
+    ''' <summary>Replaces one element of the screen definition file (Shift_JIS), which the program reads at start.</summary>
+    Friend Shared Sub 定義(ByVal element As String, ByVal value As String)
+        Dim s As String = File.ReadAllText(画面定義, Shift_JIS)
+        s = Text.RegularExpressions.Regex.Replace(s, "<" & element & "\s*/>|<" & element & ">.*?</" & element & ">", "<" & element & ">" & value & "</" & element & ">")
+        File.WriteAllText(画面定義, s, Shift_JIS)
+    End Sub
+
+    Private Shared Function LogText() As String
+        Return File.ReadAllText(Newest(C_LOG), Shift_JIS)
+    End Function
+
+    Private Shared Function PreviewAnswer(ByVal texts As List(Of String)) As KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))
+        Return Answer(Of mFrmRptPrint)(
+            Sub(f)
+                Dim t As Date = Now
+                Do While f.Viewer1.Document Is Nothing OrElse f.Viewer1.Document.Pages.Count = 0
+                    Application.DoEvents()
+                    If (Now - t).TotalSeconds > 60 Then Throw New TimeoutException("no pages")
+                Loop
+                For Each p In f.Viewer1.Document.Pages
+                    texts.Add(String.Join(" ", p.Items.Select(Function(i) i.Text)))
+                Next
+                Run(f, "Viewer1_KeyDown", f.Viewer1, New KeyEventArgs(Keys.F1))
+            End Sub)
+    End Function
+
+    <Fact>
+    Public Sub Start_opens_the_print_range_screen_and_writes_a_missing_definition()
+        File.Delete(画面定義)
+        Dim title As String = "", header As String = "", keys As New List(Of Boolean), month As String = ""
+        Session(Sub()
+                    title = gFrmプリント範囲.Text
+                    header = gFrmプリント範囲.CntHP.mcntHP_NAME(0)
+                    For n As Integer = 5 To 8
+                        keys.Add(gFrmプリント範囲.CntFP.mcntFPintF_FUNC(n))
+                    Next
+                    month = gFrmプリント範囲.txt年月From.Text
+                    Key(1)
+                End Sub)
+        Assert.True(File.Exists(画面定義))
+        Assert.Equal("MT1052地区別売上報告書", title)
+        Assert.Equal("地区別売上報告書", header)
+        Assert.All(keys, Sub(k) Assert.True(k))
+        Assert.Equal(Format(Now, "yyyy/MM"), month)
+    End Sub
+
+    <Fact>
+    Public Sub Start_command_line_picks_the_period_option_of_radio_group_two()
+        If Not File.Exists(画面定義) Then Session(Sub() Key(1))
+        Dim original As Byte() = File.ReadAllBytes(画面定義)
+        Try
+            定義("Xmlラジオ2", "　Dummy,1,期間指定    ,220,114,220,300,1,060,040,日 次   ,1,060,080,週      ,1,060,120,月　次  ,1,060,160,４半期  ,1,060,200,年　次  ,1,060,240,期間指定,")
+            Dim third As Boolean, sixth As Boolean
+            Loaded = Sub() Run(New mFrmMT1052, "subＣｏｍｍａｎｄ項目定義変換処理", New Object() {New String() {"3"}})
+            Session(Sub()
+                        third = gFrmプリント範囲.gudtラジオボックス項目Data(2).mblnchkNm3_Chk
+                        sixth = gFrmプリント範囲.gudtラジオボックス項目Data(2).mblnchkNm6_Chk
+                        Key(1)
+                    End Sub)
+            Assert.True(third)
+            Assert.False(sixth)
+        Finally
+            File.WriteAllBytes(画面定義, original)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub F5_shows_the_report_in_the_preview_and_F1_closes_it()
+        Dim texts As New List(Of String)
+        Session(Sub()
+                    基準()
+                    gFrmプリント範囲.txtレポートTo.Text = "98765"
+                    Key(5)
+                    Key(1)
+                End Sub, PreviewAnswer(texts))
+        Assert.NotEmpty(texts)
+        Assert.Contains("98765", texts(0))
+        Assert.Contains("地区別売上報告書", texts(0))
+        Assert.Contains("4月", texts(0))
+        Assert.Contains("合計", texts(0))
+        Assert.Contains(gFnc店舗名称(1), texts(0))
+        Assert.Contains("プレビュー", LogText())
+    End Sub
+
+    <Fact>
+    Public Sub F6_prints_directly_to_the_named_printer()
+        If Not File.Exists(画面定義) Then Session(Sub() Key(1))
+        Dim original As Byte() = File.ReadAllBytes(画面定義)
+        Try
+            定義("Xmlプリンター", "PDF")
+            Dim header As String = ""
+            Session(Sub()
+                        基準()
+                        Key(6)
+                        header = gFrmプリント範囲.CntHP.mcntHP_lbl(11).Text
+                        Key(1)
+                    End Sub)
+            Assert.Equal("印字：PDF", header)
+            Assert.Contains("即印字", LogText())
+        Finally
+            File.WriteAllBytes(画面定義, original)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub F7_writes_the_report_as_PDF()
+        File.Delete("/tmp/MT1052/PDF/地区別売上報告書_MT1052.PDF")
+        Dim panel As String = ""
+        Session(Sub()
+                    基準()
+                    Key(7)
+                    panel = gFrmプリント範囲.CntFP.mcntFPstrMsg
+                    Key(1)
+                End Sub, SaveAnswer())
+        Dim pdf As String = "/tmp/MT1052/PDF/地区別売上報告書_MT1052.PDF"
+        Dim text As String = Pdftotext(pdf)
+        Assert.Equal(Message(29), panel)
+        Assert.Contains("地区別売上報告書", text)
+        Assert.Contains(Format(Sql("SELECT sum(urkei) FROM urtzm WHERE tenpo = 1 AND chiku = 1 AND uriymd BETWEEN 20260301 AND 20260331"), "###,###,##0"), text)
+        Assert.Contains("ＰＤＦ", LogText())
+    End Sub
+
+    <Fact>
+    Public Sub F8_writes_title_header_and_one_line_per_store_and_district()
+        File.Delete(C_CSV)
+        Dim panel As String = ""
+        Session(Sub()
+                    基準()
+                    Key(8)
+                    panel = gFrmプリント範囲.CntFP.mcntFPstrMsg
+                    Key(1)
+                End Sub, SaveAnswer())
+        Dim lines As String() = File.ReadAllLines(C_CSV, Shift_JIS)
+        Assert.Equal(Message(27), panel)
+        Assert.Equal("地区別売上報告書(MT1052)", lines(0))
+        Assert.StartsWith("店舗,店舗名称,地区,地区名称,4月＿登録会員数,", lines(1))
+        Assert.Equal(Sql("SELECT count(DISTINCT (tenpo, chiku)) FROM urtzm WHERE uriymd BETWEEN 20250401 AND 20260331"), lines.Length - 2)
+        ' Store 1, district 1, March 2026 (the fifth block of five from the end).
+        Dim cells As String() = lines.First(Function(l) l.StartsWith("1,")).Split(","c)
+        Const C_月 As String = " FROM urtzm WHERE tenpo = 1 AND chiku = 1 AND uriymd BETWEEN 20260301 AND 20260331"
+        Assert.Equal("北地区", cells(3))
+        Assert.Equal(Sql("SELECT count(*) FROM kmf WHERE kaisya = 1 AND chiku = 1 AND touroku BETWEEN 20260301 AND 20260331"), CDec(cells(59)))
+        Assert.Equal(Sql("SELECT count(DISTINCT nullif(tokui, 0))" & C_月), CDec(cells(60)))
+        Assert.Equal(Sql("SELECT sum(urkei)" & C_月), CDec(cells(61)))
+        Assert.Equal(Sql("SELECT sum(kosu)" & C_月), CDec(cells(62)))
+        Assert.Equal(Sql("SELECT count(DISTINCT denno)" & C_月), CDec(cells(63)))
+        Assert.Equal(Sql("SELECT sum(urkei) FROM urtzm WHERE tenpo = 1 AND chiku = 1 AND uriymd BETWEEN 20250401 AND 20260331"), CDec(cells(66)))
+    End Sub
+
+    <Fact>
+    Public Sub F1_ends_and_writes_staff_level_and_last_CSV_path_back()
+        Dim original As Byte() = File.ReadAllBytes(設定)
+        File.Delete(C_CSV)
+        Try
+            Session(Sub()
+                        基準()
+                        Key(8)
+                        gFrmプリント範囲.glngIni担当者 = 42
+                        Key(1)
+                    End Sub, SaveAnswer())
+            Dim xml As String = File.ReadAllText(設定, Shift_JIS)
+            Assert.Contains("<Xml担当者>00042</Xml担当者>", xml)
+            Assert.Contains("<Xml担当Level>1</Xml担当Level>", xml)
+            Assert.Contains("<XmlCSV_WRITE_PATHLast>/tmp/MT1052/CSV</XmlCSV_WRITE_PATHLast>", xml)
+        Finally
+            File.WriteAllBytes(設定, original)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ShiftF5_opens_the_settings_screen_only_with_the_supervisor_password()
+        For Each pass As String In {"1234", "1"}
+            Dim captions As String = "", shown As Boolean
+            Session(Sub()
+                        Key(17)
+                        Key(1)
+                    End Sub,
+                    Answer(Of FrmPassWord.mFrmPassWord)(
+                        Sub(f)
+                            f.Controls.OfType(Of TextBox).First().Text = pass
+                            f.AcceptButton.PerformClick()
+                        End Sub),
+                    New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(
+                        Function(f) TypeOf f Is FrmMT1052_設定 AndAlso Not gobjPassWord.Visible,
+                        Sub(f)
+                            Dim p As FrmMT1052_設定 = CType(f, FrmMT1052_設定)
+                            shown = True
+                            captions = String.Join(" ", {1, 3, 12}.Select(Function(n) p.CntFP.mcntFPstrB_NAME(n)))
+                            p.CntFP.cntFkey_Down_Chk(1)
+                        End Sub))
+            If pass = "1234" Then
+                Assert.True(shown)
+                Assert.Equal("終了 中止 実行", captions)
+                Assert.Empty(Messages)
+            Else
+                Assert.Contains("パスワードが違います。処理を終了します。", Messages)
+            End If
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Mistakes_give_message_17_or_15_and_no_output()
+        Dim cases As New Dictionary(Of String, Action) From {
+            {"empty", Sub() gFrmプリント範囲.txt店舗From.Text = ""},
+            {"not a number", Sub() gFrmプリント範囲.txt店舗To.Text = "9x"},
+            {"from > to", Sub()
+                              gFrmプリント範囲.txtレポートFrom.Text = "4"
+                              gFrmプリント範囲.txtレポートTo.Text = "3"
+                          End Sub},
+            {"not a date", Sub() gFrmプリント範囲.txt日付From.Text = "2026/02/30"},
+            {"out of range", Sub() gFrmプリント範囲.txtレポートTo.Text = "100000"},
+            {"no box checked", Sub()
+                                   gFrmプリント範囲.chk1_1.Checked = False
+                                   gFrmプリント範囲.chk1_2.Checked = False
+                               End Sub}}
+        For Each c In cases
+            Dim panel As String = "", rows As Integer = -1
+            Session(Sub()
+                        基準()
+                        c.Value.Invoke()
+                        Key(5)
+                        panel = gFrmプリント範囲.CntFP.mcntFPstrMsg
+                        rows = gdtbMain.Rows.Count
+                        Key(1)
+                    End Sub)
+            Assert.True(Message(17) = panel, c.Key)
+            Assert.True(rows = 0, c.Key)
+        Next
+        Session(Sub()
+                    基準("2030/03/15")
+                    Key(5)
+                    Key(1)
+                End Sub)
+        Assert.Equal({Message(15)}, Messages.ToArray())
+    End Sub
+
+    Friend Shared Function Message(ByVal no As Integer) As String
+        Using cnn As New Npgsql.NpgsqlConnection(C_DB)
+            cnn.Open()
+            Using cmd As New Npgsql.NpgsqlCommand("SELECT msg FROM msg WHERE msg_no = @p", cnn)
+                cmd.Parameters.AddWithValue("p", no)
+                Return CStr(cmd.ExecuteScalar())
+            End Using
+        End Using
+    End Function
+
+    Friend Shared Function gFnc店舗名称(ByVal tenpo As Integer) As String
+        Using cnn As New Npgsql.NpgsqlConnection(C_DB)
+            cnn.Open()
+            Using cmd As New Npgsql.NpgsqlCommand("SELECT name FROM tenpo WHERE kaisya = 1 AND tenpo = @p", cnn)
+                cmd.Parameters.AddWithValue("p", tenpo)
+                Return CStr(cmd.ExecuteScalar())
+            End Using
+        End Using
+    End Function
+
+    Friend Shared Function Pdftotext(ByVal pdf As String) As String
+        Dim p As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & pdf & """ -") With {.RedirectStandardOutput = True, .UseShellExecute = False, .StandardOutputEncoding = Encoding.UTF8})
+        Dim s As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return s
+    End Function
+
+End Class
