@@ -18,18 +18,28 @@ Public Class JobTests
         gFrmプリント範囲.txt日付To.Text = strDate
     End Sub
 
-    ''' <summary>Replaces one element of the screen definition file (Shift_JIS), which the program reads at start.</summary>
-    Friend Shared Sub 定義(ByVal element As String, ByVal value As String)
-        Dim s As String = File.ReadAllText(画面定義, Shift_JIS)
-        s = Text.RegularExpressions.Regex.Replace(s, "<" & element & "\s*/>|<" & element & ">.*?</" & element & ">", "<" & element & ">" & value & "</" & element & ">")
-        File.WriteAllText(画面定義, s, Shift_JIS)
+    ''' <summary>
+    ''' Runs test with one element of the screen definition file (Shift_JIS, read at start) replaced,
+    ''' then puts the file back.
+    ''' </summary>
+    Friend Shared Sub 定義(ByVal element As String, ByVal value As String, ByVal test As Action)
+        If Not File.Exists(画面定義) Then Session(Sub() Key(1))
+        Dim original As Byte() = File.ReadAllBytes(画面定義)
+        Try
+            Dim s As String = File.ReadAllText(画面定義, Shift_JIS)
+            s = Text.RegularExpressions.Regex.Replace(s, "<" & element & "\s*/>|<" & element & ">.*?</" & element & ">", "<" & element & ">" & value & "</" & element & ">")
+            File.WriteAllText(画面定義, s, Shift_JIS)
+            test()
+        Finally
+            File.WriteAllBytes(画面定義, original)
+        End Try
     End Sub
 
     Private Shared Function LogText() As String
         Return File.ReadAllText(Newest(C_LOG), Shift_JIS)
     End Function
 
-    Private Shared Function PreviewAnswer(ByVal texts As List(Of String)) As KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))
+    Friend Shared Function PreviewAnswer(ByVal texts As List(Of String)) As KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))
         Return Answer(Of mFrmRptPrint)(
             Sub(f)
                 Dim t As Date = Now
@@ -66,22 +76,18 @@ Public Class JobTests
 
     <Fact>
     Public Sub Start_command_line_picks_the_period_option_of_radio_group_two()
-        If Not File.Exists(画面定義) Then Session(Sub() Key(1))
-        Dim original As Byte() = File.ReadAllBytes(画面定義)
-        Try
-            定義("Xmlラジオ2", "　Dummy,1,期間指定    ,220,114,220,300,1,060,040,日 次   ,1,060,080,週      ,1,060,120,月　次  ,1,060,160,４半期  ,1,060,200,年　次  ,1,060,240,期間指定,")
-            Dim third As Boolean, sixth As Boolean
-            Loaded = Sub() Run(New mFrmMT1052, "subＣｏｍｍａｎｄ項目定義変換処理", New Object() {New String() {"3"}})
-            Session(Sub()
-                        third = gFrmプリント範囲.gudtラジオボックス項目Data(2).mblnchkNm3_Chk
-                        sixth = gFrmプリント範囲.gudtラジオボックス項目Data(2).mblnchkNm6_Chk
-                        Key(1)
-                    End Sub)
-            Assert.True(third)
-            Assert.False(sixth)
-        Finally
-            File.WriteAllBytes(画面定義, original)
-        End Try
+        Dim third As Boolean, sixth As Boolean
+        定義("Xmlラジオ2", "　Dummy,1,期間指定    ,220,114,220,300,1,060,040,日 次   ,1,060,080,週      ,1,060,120,月　次  ,1,060,160,４半期  ,1,060,200,年　次  ,1,060,240,期間指定,",
+             Sub()
+                 Loaded = Sub() Run(New mFrmMT1052, "subＣｏｍｍａｎｄ項目定義変換処理", New Object() {New String() {"3"}})
+                 Session(Sub()
+                             third = gFrmプリント範囲.gudtラジオボックス項目Data(2).mblnchkNm3_Chk
+                             sixth = gFrmプリント範囲.gudtラジオボックス項目Data(2).mblnchkNm6_Chk
+                             Key(1)
+                         End Sub)
+             End Sub)
+        Assert.True(third)
+        Assert.False(sixth)
     End Sub
 
     <Fact>
@@ -104,22 +110,16 @@ Public Class JobTests
 
     <Fact>
     Public Sub F6_prints_directly_to_the_named_printer()
-        If Not File.Exists(画面定義) Then Session(Sub() Key(1))
-        Dim original As Byte() = File.ReadAllBytes(画面定義)
-        Try
-            定義("Xmlプリンター", "PDF")
-            Dim header As String = ""
-            Session(Sub()
-                        基準()
-                        Key(6)
-                        header = gFrmプリント範囲.CntHP.mcntHP_lbl(11).Text
-                        Key(1)
-                    End Sub)
-            Assert.Equal("印字：PDF", header)
-            Assert.Contains("即印字", LogText())
-        Finally
-            File.WriteAllBytes(画面定義, original)
-        End Try
+        Dim header As String = ""
+        定義("Xmlプリンター", "PDF",
+             Sub() Session(Sub()
+                               基準()
+                               Key(6)
+                               header = gFrmプリント範囲.CntHP.mcntHP_lbl(11).Text
+                               Key(1)
+                           End Sub))
+        Assert.Equal("印字：PDF", header)
+        Assert.Contains("即印字", LogText())
     End Sub
 
     <Fact>

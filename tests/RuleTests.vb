@@ -50,16 +50,7 @@ Public Class RuleTests
                     Key(5)
                     main = gdtbMain : kyaku = gdtbKyaku
                     Key(1)
-                End Sub, Answer(Of mFrmRptPrint)(
-                    Sub(f)
-                        Do While f.Viewer1.Document Is Nothing OrElse f.Viewer1.Document.Pages.Count = 0
-                            Application.DoEvents()
-                        Loop
-                        For Each p In f.Viewer1.Document.Pages
-                            texts.Add(String.Join(" ", p.Items.Select(Function(i) i.Text)))
-                        Next
-                        f.Close()
-                    End Sub))
+                End Sub, JobTests.PreviewAnswer(texts))
         Dim stores As Integer() = main.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("TENPO"))).Distinct().ToArray()
         Assert.Equal(stores.Length, texts.Count)
         For i As Integer = 0 To stores.Length - 1
