@@ -39,7 +39,8 @@ Public Class JobTests
         Return File.ReadAllText(Newest(C_LOG), Shift_JIS)
     End Function
 
-    Friend Shared Function PreviewAnswer(ByVal texts As List(Of String)) As KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))
+    ''' <summary>The preview: its pages' texts go to texts, then key (F1 closes, F9 prints) is pressed.</summary>
+    Friend Shared Function PreviewAnswer(ByVal texts As List(Of String), Optional ByVal key As Keys = Keys.F1) As KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))
         Return Answer(Of mFrmRptPrint)(
             Sub(f)
                 Dim t As Date = Now
@@ -50,7 +51,7 @@ Public Class JobTests
                 For Each p In f.Viewer1.Document.Pages
                     texts.Add(String.Join(" ", p.Items.Select(Function(i) i.Text)))
                 Next
-                Run(f, "Viewer1_KeyDown", f.Viewer1, New KeyEventArgs(Keys.F1))
+                Run(f, "Viewer1_KeyDown", f.Viewer1, New KeyEventArgs(key))
             End Sub)
     End Function
 
@@ -91,7 +92,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub F5_shows_the_report_in_the_preview_and_F1_closes_it()
+    Public Sub F5_shows_the_report_in_the_preview_where_F9_prints_and_F1_closes()
         Dim texts As New List(Of String)
         Session(Sub()
                     基準()
@@ -106,7 +107,22 @@ Public Class JobTests
         Assert.Contains("合計", texts(0))
         Assert.Contains(gFnc店舗名称(1), texts(0))
         Assert.Contains("プレビュー", LogText())
+        Dim jobs As Integer = Printed()
+        Session(Sub()
+                    基準()
+                    Key(5)
+                    Key(1)
+                End Sub, PreviewAnswer(New List(Of String), Keys.F9), DialogAnswer(Of PrintDialog)("OnClickOkButton"))
+        Assert.Equal(jobs + 1, Printed())
     End Sub
+
+    ''' <summary>The number of jobs the CUPS printer PDF has taken.</summary>
+    Private Shared Function Printed() As Integer
+        Dim p As Process = Process.Start(New ProcessStartInfo("lpstat", "-W all -o PDF") With {.RedirectStandardOutput = True, .UseShellExecute = False})
+        Dim s As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return s.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Length
+    End Function
 
     <Fact>
     Public Sub F6_prints_directly_to_the_named_printer()
@@ -165,6 +181,31 @@ Public Class JobTests
         Assert.Equal(Sql("SELECT sum(kosu)" & C_月), CDec(cells(62)))
         Assert.Equal(Sql("SELECT count(DISTINCT denno)" & C_月), CDec(cells(63)))
         Assert.Equal(Sql("SELECT sum(urkei) FROM urtzm WHERE tenpo = 1 AND chiku = 1 AND uriymd BETWEEN 20250401 AND 20260331"), CDec(cells(66)))
+    End Sub
+
+    <Fact>
+    Public Sub Output_dialog_cancelled_or_folder_missing_gives_message_21_or_22()
+        Dim cancelled As String = "", missing As String = ""
+        Session(Sub()
+                    基準()
+                    Key(8)
+                    cancelled = gFrmプリント範囲.CntFP.mcntFPstrMsg
+                    Key(1)
+                End Sub, DialogAnswer(Of FileDialog)("OnClickCancelButton"))
+        Dim original As Byte() = File.ReadAllBytes(設定)
+        Try
+            File.WriteAllText(設定, File.ReadAllText(設定, Shift_JIS).Replace("<XmlCSV_WRITE_PATH>/tmp/MT1052/CSV<", "<XmlCSV_WRITE_PATH>/tmp/MT1052/none<"), Shift_JIS)
+            Session(Sub()
+                        基準()
+                        Key(8)
+                        missing = gFrmプリント範囲.CntFP.mcntFPstrMsg
+                        Key(1)
+                    End Sub)
+        Finally
+            File.WriteAllBytes(設定, original)
+        End Try
+        Assert.Equal(Message(21), cancelled)
+        Assert.Equal(Message(22), missing)
     End Sub
 
     <Fact>

@@ -32,11 +32,16 @@ Friend Module Program
         Return New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(Function(f) TypeOf f Is T, Sub(f) act(CType(f, T)))
     End Function
 
+    ''' <summary>A common dialog (save, print) answered with one of its buttons' handlers.</summary>
+    Friend Function DialogAnswer(Of T As CommonDialog)(ByVal handler As String) As KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))
+        Return New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(
+            Function(f) TypeOf f.GetType().GetField("owner", C_FIELD)?.GetValue(f) Is T,
+            Sub(f) GetType(T).GetMethod(handler, C_FIELD).Invoke(f.GetType().GetField("owner", C_FIELD).GetValue(f), {f, EventArgs.Empty}))
+    End Function
+
     ''' <summary>The save dialog of the CSV and PDF jobs: accepts the offered file name, which must not exist.</summary>
     Friend Function SaveAnswer() As KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))
-        Return New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(
-            Function(f) TypeOf f.GetType().GetField("owner", C_FIELD)?.GetValue(f) Is SaveFileDialog,
-            Sub(f) GetType(FileDialog).GetMethod("OnClickOpenSaveButton", C_FIELD).Invoke(f.GetType().GetField("owner", C_FIELD).GetValue(f), {f, EventArgs.Empty}))
+        Return DialogAnswer(Of FileDialog)("OnClickOpenSaveButton")
     End Function
 
     ''' <summary>Fresh objects, as the program has them when it starts.</summary>
