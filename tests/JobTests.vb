@@ -296,23 +296,11 @@ Public Class JobTests
     End Sub
 
     Friend Shared Function Message(ByVal no As Integer) As String
-        Using cnn As New Npgsql.NpgsqlConnection(C_DB)
-            cnn.Open()
-            Using cmd As New Npgsql.NpgsqlCommand("SELECT msg FROM msg WHERE msg_no = @p", cnn)
-                cmd.Parameters.AddWithValue("p", no)
-                Return CStr(cmd.ExecuteScalar())
-            End Using
-        End Using
+        Return CStr(Value("SELECT msg FROM msg WHERE msg_no = @p0", no))
     End Function
 
     Friend Shared Function gFnc店舗名称(ByVal tenpo As Integer) As String
-        Using cnn As New Npgsql.NpgsqlConnection(C_DB)
-            cnn.Open()
-            Using cmd As New Npgsql.NpgsqlCommand("SELECT name FROM tenpo WHERE kaisya = 1 AND tenpo = @p", cnn)
-                cmd.Parameters.AddWithValue("p", tenpo)
-                Return CStr(cmd.ExecuteScalar())
-            End Using
-        End Using
+        Return CStr(Value("SELECT name FROM tenpo WHERE kaisya = 1 AND tenpo = @p0", tenpo))
     End Function
 
     Friend Shared Function Pdftotext(ByVal pdf As String) As String

@@ -142,17 +142,21 @@ Friend Module Program
         Next
     End Sub
 
-    ''' <summary>One value from the database replacement.</summary>
-    Friend Function Sql(ByVal query As String, ByVal ParamArray values() As Object) As Decimal
+    ''' <summary>One value from the database replacement (parameters @p0, @p1, …).</summary>
+    Friend Function Value(ByVal query As String, ByVal ParamArray values() As Object) As Object
         Using cnn As New Npgsql.NpgsqlConnection(C_DB)
             cnn.Open()
             Using cmd As New Npgsql.NpgsqlCommand(query, cnn)
                 For i As Integer = 0 To values.Length - 1
                     cmd.Parameters.AddWithValue("p" & i, values(i))
                 Next
-                Return CDec(cmd.ExecuteScalar())
+                Return cmd.ExecuteScalar()
             End Using
         End Using
+    End Function
+
+    Friend Function Sql(ByVal query As String, ByVal ParamArray values() As Object) As Decimal
+        Return CDec(Value(query, values))
     End Function
 
     ''' <summary>The newest file of a folder.</summary>
