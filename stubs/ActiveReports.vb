@@ -198,8 +198,10 @@ Namespace DataDynamics.ActiveReports
         End Property
 
         Protected Overrides Sub OnBeginPrint(ByVal e As PrintEventArgs)
-            ' Mono's Unix printing takes the paper orientation from the default page settings only
-            DefaultPageSettings.Landscape = Doc.PageSize.Width > Doc.PageSize.Height
+            ' The paper as the page is, in hundredths of an inch; Landscape stays False, since Mono would
+            ' hand CUPS the option landscape, which turns every page after the first to portrait
+            DefaultPageSettings.Landscape = False
+            DefaultPageSettings.PaperSize = New PaperSize("A4", CInt(Doc.PageSize.Width * 100), CInt(Doc.PageSize.Height * 100))
             mIdx = 0
             mLast = Doc.Pages.Count - 1
             If PrinterSettings.PrintRange = PrintRange.SomePages Then
@@ -208,11 +210,6 @@ Namespace DataDynamics.ActiveReports
             End If
             e.Cancel = mIdx > mLast
             MyBase.OnBeginPrint(e)
-        End Sub
-
-        Protected Overrides Sub OnQueryPageSettings(ByVal e As QueryPageSettingsEventArgs)
-            e.PageSettings.Landscape = Doc.PageSize.Width > Doc.PageSize.Height
-            MyBase.OnQueryPageSettings(e)
         End Sub
 
         Protected Overrides Sub OnPrintPage(ByVal e As PrintPageEventArgs)

@@ -113,20 +113,39 @@ Public Class JobTests
                     Key(5)
                     Key(1)
                 End Sub, PreviewAnswer(New List(Of String), Keys.F9), DialogAnswer(Of PrintDialog)("OnClickOkButton"))
-        Assert.Equal(jobs + 1, Printed())
+        AssertPrintedWhole(jobs)
     End Sub
 
-    ''' <summary>The number of jobs the CUPS printer PDF has taken.</summary>
+    Private Shared ReadOnly mPrinted As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+
+    ''' <summary>The number of files the CUPS printer PDF has written (~/PDF).</summary>
     Private Shared Function Printed() As Integer
-        Dim p As Process = Process.Start(New ProcessStartInfo("lpstat", "-W all -o PDF") With {.RedirectStandardOutput = True, .UseShellExecute = False})
-        Dim s As String = p.StandardOutput.ReadToEnd()
-        p.WaitForExit()
-        Return s.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Length
+        Return If(Directory.Exists(mPrinted), Directory.GetFiles(mPrinted).Length, 0)
     End Function
+
+    ''' <summary>
+    ''' Waits for the file of the print job after the ones counted in jobs; it must have two or more
+    ''' pages, each unturned and whole (holding the last column, 合計).
+    ''' </summary>
+    Private Shared Sub AssertPrintedWhole(ByVal jobs As Integer)
+        Dim t As Date = Now
+        Do While Printed() = jobs OrElse Tool("lpstat", "-o PDF") <> ""
+            If (Now - t).TotalSeconds > 60 Then Throw New TimeoutException("nothing printed")
+            Threading.Thread.Sleep(500)
+        Loop
+        Dim pdf As String = Newest(mPrinted)
+        Dim pages As Integer = CInt(Text.RegularExpressions.Regex.Match(Tool("pdfinfo", """" & pdf & """"), "Pages:\s+(\d+)").Groups(1).Value)
+        Assert.InRange(pages, 2, 99)
+        Dim info As String = Tool("pdfinfo", "-f 1 -l " & pages & " """ & pdf & """")
+        Assert.Equal(pages, Text.RegularExpressions.Regex.Matches(info, "rot:\s+0\s").Count)
+        For i As Integer = 1 To pages
+            Assert.Contains("合計", Tool("pdftotext", "-f " & i & " -l " & i & " -layout """ & pdf & """ -"))
+        Next
+    End Sub
 
     <Fact>
     Public Sub F6_prints_directly_to_the_named_printer()
-        Dim header As String = ""
+        Dim header As String = "", jobs As Integer = Printed()
         定義("Xmlプリンター", "PDF",
              Sub() Session(Sub()
                                基準()
@@ -136,6 +155,7 @@ Public Class JobTests
                            End Sub))
         Assert.Equal("印字：PDF", header)
         Assert.Contains("即印字", LogText())
+        AssertPrintedWhole(jobs)
     End Sub
 
     <Fact>
@@ -304,7 +324,12 @@ Public Class JobTests
     End Function
 
     Friend Shared Function Pdftotext(ByVal pdf As String) As String
-        Dim p As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & pdf & """ -") With {.RedirectStandardOutput = True, .UseShellExecute = False, .StandardOutputEncoding = Encoding.UTF8})
+        Return Tool("pdftotext", "-layout """ & pdf & """ -")
+    End Function
+
+    ''' <summary>What a command-line tool writes.</summary>
+    Private Shared Function Tool(ByVal name As String, ByVal args As String) As String
+        Dim p As Process = Process.Start(New ProcessStartInfo(name, args) With {.RedirectStandardOutput = True, .UseShellExecute = False, .StandardOutputEncoding = Encoding.UTF8})
         Dim s As String = p.StandardOutput.ReadToEnd()
         p.WaitForExit()
         Return s
