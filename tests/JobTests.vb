@@ -134,9 +134,9 @@ Public Class JobTests
             Threading.Thread.Sleep(500)
         Loop
         Dim pdf As String = Newest(mPrinted)
-        Dim pages As Integer = CInt(Text.RegularExpressions.Regex.Match(Tool("pdfinfo", """" & pdf & """"), "Pages:\s+(\d+)").Groups(1).Value)
+        Dim info As String = Tool("pdfinfo", "-f 1 -l 99 """ & pdf & """")
+        Dim pages As Integer = CInt(Text.RegularExpressions.Regex.Match(info, "Pages:\s+(\d+)").Groups(1).Value)
         Assert.InRange(pages, 2, 99)
-        Dim info As String = Tool("pdfinfo", "-f 1 -l " & pages & " """ & pdf & """")
         Assert.Equal(pages, Text.RegularExpressions.Regex.Matches(info, "rot:\s+0\s").Count)
         For i As Integer = 1 To pages
             Assert.Contains("合計", Tool("pdftotext", "-f " & i & " -l " & i & " -layout """ & pdf & """ -"))
