@@ -158,16 +158,22 @@ Public Class JobTests
         AssertPrintedWhole(jobs)
     End Sub
 
+    ''' <summary>Presses function key n with the base date set; returns the panel's message, then F1 ends.</summary>
+    Private Shared Function PanelAfter(ByVal n As Integer, ByVal ParamArray answers() As KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))) As String
+        Dim msg As String = ""
+        Session(Sub()
+                    基準()
+                    Key(n)
+                    msg = gFrmプリント範囲.CntFP.mcntFPstrMsg
+                    Key(1)
+                End Sub, answers)
+        Return msg
+    End Function
+
     <Fact>
     Public Sub F7_writes_the_report_as_PDF()
         File.Delete("/tmp/MT1052/PDF/地区別売上報告書_MT1052.PDF")
-        Dim panel As String = ""
-        Session(Sub()
-                    基準()
-                    Key(7)
-                    panel = gFrmプリント範囲.CntFP.mcntFPstrMsg
-                    Key(1)
-                End Sub, SaveAnswer())
+        Dim panel As String = PanelAfter(7, SaveAnswer())
         Dim pdf As String = "/tmp/MT1052/PDF/地区別売上報告書_MT1052.PDF"
         Dim text As String = Pdftotext(pdf)
         Assert.Equal(Message(29), panel)
@@ -179,13 +185,7 @@ Public Class JobTests
     <Fact>
     Public Sub F8_writes_title_header_and_one_line_per_store_and_district()
         File.Delete(C_CSV)
-        Dim panel As String = ""
-        Session(Sub()
-                    基準()
-                    Key(8)
-                    panel = gFrmプリント範囲.CntFP.mcntFPstrMsg
-                    Key(1)
-                End Sub, SaveAnswer())
+        Dim panel As String = PanelAfter(8, SaveAnswer())
         Dim lines As String() = File.ReadAllLines(C_CSV, Shift_JIS)
         Assert.Equal(Message(27), panel)
         Assert.Equal("地区別売上報告書(MT1052)", lines(0))
@@ -205,22 +205,11 @@ Public Class JobTests
 
     <Fact>
     Public Sub Output_dialog_cancelled_or_folder_missing_gives_message_21_or_22()
-        Dim cancelled As String = "", missing As String = ""
-        Session(Sub()
-                    基準()
-                    Key(8)
-                    cancelled = gFrmプリント範囲.CntFP.mcntFPstrMsg
-                    Key(1)
-                End Sub, DialogAnswer(Of FileDialog)("OnClickCancelButton"))
+        Dim cancelled As String = PanelAfter(8, DialogAnswer(Of FileDialog)("OnClickCancelButton")), missing As String = ""
         Dim original As Byte() = File.ReadAllBytes(設定)
         Try
             File.WriteAllText(設定, File.ReadAllText(設定, Shift_JIS).Replace("<XmlCSV_WRITE_PATH>/tmp/MT1052/CSV<", "<XmlCSV_WRITE_PATH>/tmp/MT1052/none<"), Shift_JIS)
-            Session(Sub()
-                        基準()
-                        Key(8)
-                        missing = gFrmプリント範囲.CntFP.mcntFPstrMsg
-                        Key(1)
-                    End Sub)
+            missing = PanelAfter(8)
         Finally
             File.WriteAllBytes(設定, original)
         End Try
