@@ -11,13 +11,15 @@ if [ -n "$need" ]; then
 fi
 bash stubs/db/start.sh
 # CUPS with its PDF printer stands in for a printer (queue PDF, output in ~/PDF).
-pgrep -x cupsd >/dev/null || /usr/sbin/cupsd
+# Only a live one counts: a killed one can linger as a zombie.
+pgrep -x -r R,S,D cupsd >/dev/null || /usr/sbin/cupsd
 for i in 1 2 3 4 5; do
   lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -E -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null && break
   sleep 1
 done
 export DISPLAY="${MT1052_DISPLAY:-:99}"
 if ! pgrep -f "Xvfb $DISPLAY" >/dev/null; then
+  rm -f "/tmp/.X${DISPLAY#:}-lock"  # left by a killed Xvfb
   (Xvfb "$DISPLAY" -screen 0 1280x1024x24 >/dev/null 2>&1 &) ; sleep 2
 fi
 mkdir -p /tmp/MT1052/CSV /tmp/MT1052/PDF /tmp/MT1052/LOG

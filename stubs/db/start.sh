@@ -14,6 +14,11 @@ if ! $BIN/pg_isready -q -h 127.0.0.1 -p 55432; then
     chmod 700 "$PGDATA"
     as_pg $BIN/initdb -D "$PGDATA" -U postgres -A trust -E UTF8 --locale=C.UTF-8 >/dev/null
   fi
+  # A lock file left by a killed server (gone, a zombie, or its number reused) would stop the start.
+  pid=$(head -1 "$PGDATA/postmaster.pid" 2>/dev/null || true)
+  if [ -n "$pid" ] && ! ps -o stat=,comm= -p "$pid" | grep -q '^ *[^Z ]* *postgres$'; then
+    rm -f "$PGDATA/postmaster.pid"
+  fi
   as_pg $BIN/pg_ctl -D "$PGDATA" -l "$PGDATA/server.log" -w \
     -o "-c listen_addresses=127.0.0.1 -c port=55432 -c unix_socket_directories=''" start >/dev/null
 fi
