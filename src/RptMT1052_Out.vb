@@ -1175,11 +1175,8 @@ Public Class RptMT1052_Out
         ' AddMonths keeps the day where it can and clamps it to the last day of a shorter month.
         ' Only the month part is used afterwards.
         dtm月 = dtmDate.AddMonths(intMonth)
-        ' This takes characters 5 and 6 of the date string with its "/" removed. It relies on the
-        ' current culture writing dates year first, with four digits, "/" separators and a
-        ' two-digit month, so that "yyyy/MM/dd" becomes "yyyyMMdd". Any other short date form
-        ' picks the wrong characters, or text that does not convert to Integer.
-        int月 = Mid(Replace(dtm月, "/", ""), 5, 2)
+        ' The month is taken from the Date itself, whatever the machine's short date format.
+        int月 = dtm月.Month
         Return int月
     End Function
 
@@ -1404,6 +1401,8 @@ Public Class RptMT1052_Out
         For mintIndex = 1 To 15
             ' The label set is chosen by the item's own mintIndex and not by the loop counter. An
             ' item whose mintIndex is 2 or 12 to 15 gets no label here.
+            ' intI counts the flagged items so far: the item's place in mudt検索項目Data.
+            If gFrmプリント範囲.gudt項目Data(mintIndex).mintFlag = 1 Then intI = intI + 1
             Select Case gFrmプリント範囲.gudt項目Data(mintIndex).mintIndex
                 Case 1
                     With gFrmプリント範囲.gudt項目Data(mintIndex)
@@ -1414,13 +1413,13 @@ Public Class RptMT1052_Out
                             If .mintToTxtFlag = 1 Then
                                 lbl1Kara.Visible = True
                                 lbl1To.Visible = True
-                                lbl1To.Text = mudt検索項目Data(1).strTo
+                                lbl1To.Text = mudt検索項目Data(intI).strTo
                             End If
                             lbl1.Visible = True
                             lbl1From.Visible = True
                             ' Any "*" in the item name is removed before it is printed.
                             lbl1.Text = Replace(.mstrName, "*", "")
-                            lbl1From.Text = mudt検索項目Data(1).strFrom
+                            lbl1From.Text = mudt検索項目Data(intI).strFrom
                         End If
                     End With
                 Case 3
@@ -1429,12 +1428,12 @@ Public Class RptMT1052_Out
                             If .mintToTxtFlag = 1 Then
                                 lbl2Kara.Visible = True
                                 lbl2To.Visible = True
-                                lbl2To.Text = mudt検索項目Data(3).strTo
+                                lbl2To.Text = mudt検索項目Data(intI).strTo
                             End If
                             lbl2.Visible = True
                             lbl2From.Visible = True
                             lbl2.Text = Replace(.mstrName, "*", "")
-                            lbl2From.Text = mudt検索項目Data(3).strFrom
+                            lbl2From.Text = mudt検索項目Data(intI).strFrom
                         End If
                     End With
                 Case 4
@@ -1443,12 +1442,12 @@ Public Class RptMT1052_Out
                             If .mintToTxtFlag = 1 Then
                                 lbl3Kara.Visible = True
                                 lbl3To.Visible = True
-                                lbl3To.Text = mudt検索項目Data(4).strTo
+                                lbl3To.Text = mudt検索項目Data(intI).strTo
                             End If
                             lbl3.Visible = True
                             lbl3From.Visible = True
                             lbl3.Text = Replace(.mstrName, "*", "")
-                            lbl3From.Text = mudt検索項目Data(4).strFrom
+                            lbl3From.Text = mudt検索項目Data(intI).strFrom
                         End If
                     End With
                 Case 5
@@ -1457,12 +1456,12 @@ Public Class RptMT1052_Out
                             If .mintToTxtFlag = 1 Then
                                 lbl4Kara.Visible = True
                                 lbl4To.Visible = True
-                                lbl4To.Text = mudt検索項目Data(5).strTo
+                                lbl4To.Text = mudt検索項目Data(intI).strTo
                             End If
                             lbl4.Visible = True
                             lbl4From.Visible = True
                             lbl4.Text = Replace(.mstrName, "*", "")
-                            lbl4From.Text = mudt検索項目Data(5).strFrom
+                            lbl4From.Text = mudt検索項目Data(intI).strFrom
                         End If
                     End With
                 Case 6
@@ -1471,12 +1470,12 @@ Public Class RptMT1052_Out
                             If .mintToTxtFlag = 1 Then
                                 lbl5Kara.Visible = True
                                 lbl5To.Visible = True
-                                lbl5To.Text = mudt検索項目Data(6).strTo
+                                lbl5To.Text = mudt検索項目Data(intI).strTo
                             End If
                             lbl5.Visible = True
                             lbl5From.Visible = True
                             lbl5.Text = Replace(.mstrName, "*", "")
-                            lbl5From.Text = mudt検索項目Data(6).strFrom
+                            lbl5From.Text = mudt検索項目Data(intI).strFrom
                         End If
                     End With
                 Case 7
@@ -1485,12 +1484,12 @@ Public Class RptMT1052_Out
                             If .mintToTxtFlag = 1 Then
                                 lbl6Kara.Visible = True
                                 lbl6To.Visible = True
-                                lbl6To.Text = mudt検索項目Data(7).strTo
+                                lbl6To.Text = mudt検索項目Data(intI).strTo
                             End If
                             lbl6.Visible = True
                             lbl6From.Visible = True
                             lbl6.Text = Replace(.mstrName, "*", "")
-                            lbl6From.Text = mudt検索項目Data(7).strFrom
+                            lbl6From.Text = mudt検索項目Data(intI).strFrom
                         End If
                     End With
                 Case 8
@@ -1499,12 +1498,12 @@ Public Class RptMT1052_Out
                             If .mintToTxtFlag = 1 Then
                                 lbl7Kara.Visible = True
                                 lbl7To.Visible = True
-                                lbl7To.Text = mudt検索項目Data(8).strTo
+                                lbl7To.Text = mudt検索項目Data(intI).strTo
                             End If
                             lbl7.Visible = True
                             lbl7From.Visible = True
                             lbl7.Text = Replace(.mstrName, "*", "")
-                            lbl7From.Text = mudt検索項目Data(8).strFrom
+                            lbl7From.Text = mudt検索項目Data(intI).strFrom
                         End If
                     End With
                 Case 9
@@ -1513,12 +1512,12 @@ Public Class RptMT1052_Out
                             If .mintToTxtFlag = 1 Then
                                 lbl8Kara.Visible = True
                                 lbl8To.Visible = True
-                                lbl8To.Text = mudt検索項目Data(9).strTo
+                                lbl8To.Text = mudt検索項目Data(intI).strTo
                             End If
                             lbl8.Visible = True
                             lbl8From.Visible = True
                             lbl8.Text = Replace(.mstrName, "*", "")
-                            lbl8From.Text = mudt検索項目Data(9).strFrom
+                            lbl8From.Text = mudt検索項目Data(intI).strFrom
                         End If
                     End With
                 Case 10
@@ -1527,12 +1526,12 @@ Public Class RptMT1052_Out
                             If .mintToTxtFlag = 1 Then
                                 lbl9Kara.Visible = True
                                 lbl9To.Visible = True
-                                lbl9To.Text = mudt検索項目Data(10).strTo
+                                lbl9To.Text = mudt検索項目Data(intI).strTo
                             End If
                             lbl9.Visible = True
                             lbl9From.Visible = True
                             lbl9.Text = Replace(.mstrName, "*", "")
-                            lbl9From.Text = mudt検索項目Data(10).strFrom
+                            lbl9From.Text = mudt検索項目Data(intI).strFrom
                         End If
                     End With
                 Case 11
@@ -1541,12 +1540,12 @@ Public Class RptMT1052_Out
                             If .mintToTxtFlag = 1 Then
                                 lbl10Kara.Visible = True
                                 lbl10To.Visible = True
-                                lbl10To.Text = mudt検索項目Data(11).strTo
+                                lbl10To.Text = mudt検索項目Data(intI).strTo
                             End If
                             lbl10.Visible = True
                             lbl10From.Visible = True
                             lbl10.Text = Replace(.mstrName, "*", "")
-                            lbl10From.Text = mudt検索項目Data(11).strFrom
+                            lbl10From.Text = mudt検索項目Data(intI).strFrom
                         End If
                     End With
             End Select

@@ -114,6 +114,17 @@ Public Class JobTests
                     Key(1)
                 End Sub, PreviewAnswer(New List(Of String), Keys.F9), DialogAnswer(Of PrintDialog)("OnClickOkButton"))
         AssertPrintedWhole(jobs)
+        ' With the base month hidden, the header still prints the date and district ranges.
+        texts.Clear()
+        定義("Xml年月", "Dummy,基準年月*:     ,0000,000,0220,0176,0002,0001,0900,00000,0002,年月                  ,000000000,0000000000000,0000000999999,0000000008,00000000,年月を設定してください。                                   ,                  ,",
+             Sub() Session(Sub()
+                               基準()
+                               gFrmプリント範囲.txtレポートTo.Text = "98765"
+                               Key(5)
+                               Key(1)
+                           End Sub, PreviewAnswer(texts)))
+        Assert.Contains("2026/03/15", texts(0))
+        Assert.Contains("98765", texts(0))
     End Sub
 
     Private Shared ReadOnly mPrinted As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
