@@ -155,11 +155,8 @@ Partial Public Class mFrmMT1052
         ' so the header prints 4.
         Dim dateTemp As Date = dtmDate.AddMonths(intMonth)
 
-        ' The Date is converted to text with the current culture's short date format. Removing "/"
-        ' and taking two characters from position 5 gives the month only when that format is a
-        ' zero-padded year/month/day with a four-digit year. For example, 2019/04/12 becomes
-        ' "20190412", which yields "04" and then 4.
-        fnc月取得 = CInt(Mid(Replace(dateTemp, "/", ""), 5, 2))
+        ' The month is taken from the Date itself, whatever the machine's short date format.
+        fnc月取得 = dateTemp.Month
 
     End Function
 

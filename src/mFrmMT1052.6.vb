@@ -337,6 +337,7 @@ Partial Public Class mFrmMT1052
                         If mdecRec_Cnt > 0 Then
                             gintPrintType = 1     '帳票タイプ
                             frmRptPrint.ShowDialog()     ' レポート出力 プレビュー
+                            frmRptPrint.Dispose()
                             ' A new mFrmRptPrint is created on each call, and only one case uses
                             ' it.
                             frmRptPrint = Nothing
@@ -349,6 +350,7 @@ Partial Public Class mFrmMT1052
                         If mdecRec_Cnt > 0 Then
                             gintPrintType = 2     '帳票タイプ
                             frmRptPrint.ShowDialog()     ' レポート出力 印刷
+                            frmRptPrint.Dispose()
                             frmRptPrint = Nothing
                         End If
                     End If
@@ -371,6 +373,7 @@ Partial Public Class mFrmMT1052
                             If lngRtn = 0 Then
                                 gintPrintType = 3                      '帳票タイプ
                                 frmRptPrint.ShowDialog()               ' レポート出力 PDF
+                                frmRptPrint.Dispose()
                                 frmRptPrint = Nothing
                             End If
 

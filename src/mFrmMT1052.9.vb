@@ -50,10 +50,9 @@ Partial Public Class mFrmMT1052
         datEnd = CType(gFrmプリント範囲.txt日付From.Text, Date)
         datEnd = datEnd.AddMonths(intEnd)
 
-        ' Relies on the current culture's short date using "/" separators; a yyyy/MM/dd format
-        ' gives an eight-digit yyyyMMdd value.
-        gobj日付管理.mintStartDate = Replace(datStart, "/", "")
-        gobj日付管理.mintEndDate = Replace(datEnd, "/", "")
+        ' Eight-digit yyyyMMdd values, whatever the machine's short date format.
+        gobj日付管理.mintStartDate = Format(datStart, "yyyyMMdd")
+        gobj日付管理.mintEndDate = Format(datEnd, "yyyyMMdd")
 
         ' Both range calls run only after the start, end and calendar settings above are set.
         gobj日付管理.Fnc日付範囲取得()
