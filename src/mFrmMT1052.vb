@@ -329,11 +329,11 @@ Partial Public Class mFrmMT1052
                 .mcntHP_NAME(6) = Format(gintIni端末, "####0")
                 .mcntHP_NAME(7) = "担当者:"
                 .mcntHP_NAME(8) = Format(glngIni担当者, "####0")
-                ' If the screen definition names a printer, it goes in header slot 11 (C_担当者).
-                ' Slots 0 to 8 are filled above.
+                ' If the screen definition names a printer, it goes in header slot 11. Slots 0 to 8
+                ' are filled above.
                 If Len(mXml画面定義.Xmlプリンター.Trim()) > 0 Then
-                    .mcntHP_NAME(C_担当者) = mXml画面定義.Xmlプリンター
-                    gHandle = .mcntHP_lbl(C_担当者).Handle
+                    .mcntHP_NAME(11) = mXml画面定義.Xmlプリンター
+                    gHandle = .mcntHP_lbl(11).Handle
                 End If
                 'ヘッダー名称、キャプション表示
 
@@ -455,7 +455,7 @@ Partial Public Class mFrmMT1052
         Dim index As Integer
 
         With gFrmプリント範囲
-            index = 2
+            index = C_ラジオ2
 
             ' The command line is applied only when radio group 2 has mintFlag 1.
             If .gudtラジオボックス項目Data(index).mintFlag = 1 Then

@@ -244,8 +244,7 @@ Partial Public Class mFrmMT1052
         '-------  「先週のお客様」部分の集計 -------
         '日付条件取得(前年分：全体件数取得用)
         '進捗度再設定
-        gFrmプリント範囲.CntFP.mcntFPintPbar(1) = C_F設定   'プログレスバーカウント
-        ' C_F設定 is 17, so the count sequence stays continuous between 16 and 18.
+        gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 17   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
         Call 検索用日付取得(-3, -3)
 
@@ -681,9 +680,7 @@ Partial Public Class mFrmMT1052
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
         gFrm集計明細.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
         gFrm集計明細.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        ' C_得意先 is 10, which makes this the slot for offset -10 and matches the literal index 10
-        ' used for the summary copy above.
-        Call sub客数取得_Main(C_得意先)
+        Call sub客数取得_Main(10)
 
         '-------  「先週のお客様」部分の集計 -------
         '日付条件取得(前年分：全体件数取得用)
@@ -706,7 +703,7 @@ Partial Public Class mFrmMT1052
         mdecRec_Cnt = mdecRec_Cnt + frmM9.gudtOutTable_1.Rows.Count
         frmM9 = Nothing
         ' Same slot 10 as the summary copy and sub客数取得_Main for this period.
-        Call subdtbData_To_dtbMain_Syori(C_得意先)
+        Call subdtbData_To_dtbMain_Syori(10)
 
         '-------  「本日のお客様」部分の１０週間前の集計 -------
         '日付条件取得(先週分：全体件数取得用)
@@ -728,7 +725,7 @@ Partial Public Class mFrmMT1052
         frmV = Nothing
 
         '客数データを加工(「本日のお客様」のDataを、データテーブル(gdtbMain)に、移し変える処理）
-        Call subdtbData_To_dtbR_Kyaku_Syori(C_担当者)
+        Call subdtbData_To_dtbR_Kyaku_Syori(11)
 
         '-------  「前年同曜日のお客様」部分の前年の集計  -------
         '日付条件取得(前年分：全体件数取得用)
@@ -745,9 +742,7 @@ Partial Public Class mFrmMT1052
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
         gFrm集計明細.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
         gFrm集計明細.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        ' C_担当者 is 11, which makes this the slot for offset -11, matching the summary copy of the
-        ' same period.
-        Call sub客数取得_Main(C_担当者)
+        Call sub客数取得_Main(11)
 
         '-------  「先週のお客様」部分の集計 -------
         '日付条件取得(前年分：全体件数取得用)
@@ -770,7 +765,7 @@ Partial Public Class mFrmMT1052
         mdecRec_Cnt = mdecRec_Cnt + frmM10.gudtOutTable_1.Rows.Count
         frmM10 = Nothing
         ' Same slot 11 as the other two steps of the offset -11 period.
-        Call subdtbData_To_dtbMain_Syori(C_担当者)
+        Call subdtbData_To_dtbMain_Syori(11)
 
         '-------  本日部分の集計 -------
         '進捗度再設定

@@ -143,16 +143,12 @@ Partial Public Class mFrmMT1052
                 Case 10
                     lngRowCnt = .gudtOutTable_1.Rows.Count      '件数
                     For lngCnt = 0 To lngRowCnt - 1
-                        ' C_得意先 equals 10, so period 10 still lands in the M_R_MEM_10 column.
-                        ' Changing this constant would move period 10 to another column.
-                        subRowData_R_Kyaku_Syori(C_得意先, .gudtOutTable_1.Rows.Item(lngCnt))
+                        subRowData_R_Kyaku_Syori(10, .gudtOutTable_1.Rows.Item(lngCnt))
                     Next
                 Case 11
                     lngRowCnt = .gudtOutTable_1.Rows.Count      '件数
                     For lngCnt = 0 To lngRowCnt - 1
-                        ' C_担当者 equals 11, so period 11 still lands in the M_R_MEM_11 column.
-                        ' Changing this constant would move period 11 to another column.
-                        subRowData_R_Kyaku_Syori(C_担当者, .gudtOutTable_1.Rows.Item(lngCnt))
+                        subRowData_R_Kyaku_Syori(11, .gudtOutTable_1.Rows.Item(lngCnt))
                     Next
                 Case 13  'Total
 
@@ -323,13 +319,13 @@ Partial Public Class mFrmMT1052
                     frmB = Nothing
                     .CntFP.cntsubFP_Disp(1)
 
-                Case 1
+                Case C_F終了
                     '終了
                     glngIni担当者 = .glngIni担当者
                     .Close()
                     Me.Close()
 
-                Case 5
+                Case C_F印刷
                     If fnc実行条件チェック() Then
                         subプリント実行処理()                           ' 共通処理
                         ' The report is only shown when the common step counted at least one
@@ -344,7 +340,7 @@ Partial Public Class mFrmMT1052
 
                         End If
                     End If
-                Case 6
+                Case C_F即印刷
                     If fnc実行条件チェック() Then
                         subプリント実行処理()                           ' 共通処理
                         If mdecRec_Cnt > 0 Then
@@ -355,7 +351,7 @@ Partial Public Class mFrmMT1052
                         End If
                     End If
 
-                Case 7
+                Case C_FＰＤＦ
                     If fnc実行条件チェック() Then
                         subプリント実行処理()                           ' 共通処理
                         If mdecRec_Cnt > 0 Then
@@ -384,7 +380,7 @@ Partial Public Class mFrmMT1052
                             .CntFP.cntsubFP_Disp(5)
                         End If
                     End If
-                Case 8
+                Case C_FＣＳＶ
                     '【呼び出し】
                     If fnc実行条件チェック() Then
                         subプリント実行処理()                           ' 共通処理
@@ -418,8 +414,8 @@ Partial Public Class mFrmMT1052
             '①エラー判定
             If .mblnERR_On Then
                 With gobjCommDB
-                    ' Both failures show the same message, number C_F設定 (17).
-                    If .FncGET_MSG(C_F設定, C_F設定) Then
+                    ' Both failures show the same message, number 17.
+                    If .FncGET_MSG(17, 17) Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                 End With
@@ -433,7 +429,7 @@ Partial Public Class mFrmMT1052
             If Not .chk1_1.Checked And Not .chk1_2.Checked Then
                 With gobjCommDB
                     ' 選択してください
-                    If .FncGET_MSG(C_F設定, C_F設定) Then
+                    If .FncGET_MSG(17, 17) Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                 End With
@@ -474,13 +470,11 @@ Partial Public Class mFrmMT1052
             .gPara基本(3).intGroup = 0                     '店舗
             .gPara基本(20).intGroup = 1                    'レジ
 
-            ' Index 17 is C_F設定, the same constant this form uses as its settings code and message
-            ' number.
-            .gPara取得(C_F設定).blnGetFlag = True        'F設定
+            .gPara取得(17).blnGetFlag = True
             .gPara明細(22).blnGetFlag = True               '集計項目
 
             '項目名-1 （条件）
-            If gudt項目Data(1).mintFlag = 1 Then
+            If gudt項目Data(C_店舗).mintFlag = 1 Then
                 '①　指定なし
                 If gintIni処理店舗 = 99999 Then
                     '--指定なしの場合-----------------------------------------------------
@@ -509,7 +503,7 @@ Partial Public Class mFrmMT1052
             .gPara基本(1).blnWhereFlag = True        'WhereFlag
 
             '項目名-7 （条件）
-            If gudt項目Data(7).mintFlag = 1 Then
+            If gudt項目Data(C_仕入先).mintFlag = 1 Then
                 ' The supplier range counts as unset only when it is 0 to 999999 or more. Any
                 ' narrower range turns the condition on.
                 If CType(gFrmプリント範囲.txt仕入先From.Text, Long) = 0 And CType(gFrmプリント範囲.txt仕入先To.Text, Long) >= 999999 Then
@@ -532,16 +526,16 @@ Partial Public Class mFrmMT1052
 
                 Else
                     '--From To指定時------------------------------------------------
-                    .gPara基本(C_担当者).blnWhereFlag = True        'WhereFlag
+                    .gPara基本(11).blnWhereFlag = True        'WhereFlag
 
-                    .gPara基本(C_担当者).lngFrom = CType(gFrmプリント範囲.txt担当者From.Text, Long)    'From
-                    .gPara基本(C_担当者).lngTo = CType(gFrmプリント範囲.txt担当者To.Text, Long)        'To
+                    .gPara基本(11).lngFrom = CType(gFrmプリント範囲.txt担当者From.Text, Long)    'From
+                    .gPara基本(11).lngTo = CType(gFrmプリント範囲.txt担当者To.Text, Long)        'To
                 End If
             End If
 
             '項目名-10（条件）
             If gudt項目Data(C_得意先).mintFlag = 1 Then
-                ' The customer range is stored in slot 12 of gPara基本, not in slot C_得意先 (10).
+                ' The customer range is stored in slot 12 of gPara基本, not in slot 10.
                 If CType(gFrmプリント範囲.txt得意先From.Text, Long) = 0 And CType(gFrmプリント範囲.txt得意先To.Text, Long) >= 9999999999999 Then
                     '--指定なしの場合（個別設定不要）-------------------------------------
 

@@ -134,7 +134,7 @@ Partial Public Class mFrmMT1052
 
             '条件設定（１２）
             '店舗
-            If gudt項目Data(1).mintFlag = 1 Then
+            If gudt項目Data(C_店舗).mintFlag = 1 Then
                 ' A processing store of 99999 means all stores; any other value pins the range to
                 ' that store, whatever is on the screen.
                 If gintIni処理店舗 = 99999 Then '全店が対象
@@ -158,7 +158,7 @@ Partial Public Class mFrmMT1052
             .gPara基本(1).blnWhereFlag = True
 
             ''大分類
-            If gudt項目Data(4).mintFlag = 1 Then
+            If gudt項目Data(C_大分).mintFlag = 1 Then
                 ' On the full range the flag is left as it is, so no class condition is set here.
                 If CLng(gFrmプリント範囲.txt大分類From.Text) = 0 And CLng(gFrmプリント範囲.txt大分類To.Text) >= 9999 Then
                 Else
@@ -168,7 +168,7 @@ Partial Public Class mFrmMT1052
                 End If
             End If
             ''分類
-            If gudt項目Data(5).mintFlag = 1 Then
+            If gudt項目Data(C_分類).mintFlag = 1 Then
                 If CLng(gFrmプリント範囲.txt分類From.Text) = 0 And CLng(gFrmプリント範囲.txt分類To.Text) >= 9999 Then
                 Else
                     .gPara基本(5).blnWhereFlag = True
@@ -178,7 +178,7 @@ Partial Public Class mFrmMT1052
             End If
 
             ''部門
-            If gudt項目Data(6).mintFlag = 1 Then
+            If gudt項目Data(C_部門).mintFlag = 1 Then
                 If CLng(gFrmプリント範囲.txt部門From.Text) = 0 And CLng(gFrmプリント範囲.txt部門To.Text) >= 9999 Then
                 Else
                     .gPara基本(6).blnWhereFlag = True
@@ -188,7 +188,7 @@ Partial Public Class mFrmMT1052
             End If
 
             ''仕入先
-            If gudt項目Data(7).mintFlag = 1 Then
+            If gudt項目Data(C_仕入先).mintFlag = 1 Then
                 If CLng(gFrmプリント範囲.txt仕入先From.Text) = 0 And CLng(gFrmプリント範囲.txt仕入先To.Text) >= 999999 Then
                 Else
                     .gPara基本(7).blnWhereFlag = True
@@ -198,7 +198,7 @@ Partial Public Class mFrmMT1052
             End If
 
             ''メーカー
-            If gudt項目Data(8).mintFlag = 1 Then
+            If gudt項目Data(C_メーカー).mintFlag = 1 Then
                 If CLng(gFrmプリント範囲.txtメーカーFrom.Text) = 0 And CLng(gFrmプリント範囲.txtメーカーTo.Text) >= 999999999 Then
                 Else
                     .gPara基本(8).blnWhereFlag = True
@@ -207,7 +207,7 @@ Partial Public Class mFrmMT1052
                 End If
             End If
             ''クラス
-            If gudt項目Data(12).mintFlag = 1 Then
+            If gudt項目Data(C_クラス).mintFlag = 1 Then
                 ' Screen item numbers and gPara基本 numbers differ here and in the blocks below, so
                 ' keep each pair together when moving code.
                 If CLng(gFrmプリント範囲.txtクラスFrom.Text) = 0 And CLng(gFrmプリント範囲.txtクラスTo.Text) >= 9999 Then
@@ -219,22 +219,22 @@ Partial Public Class mFrmMT1052
             End If
 
             ''商品
-            If gudt項目Data(9).mintFlag = 1 Then
+            If gudt項目Data(C_商品).mintFlag = 1 Then
                 ' This upper bound is beyond Integer, which is why the texts go through CLng.
                 If CLng(gFrmプリント範囲.txt商品From.Text) = 0 And CLng(gFrmプリント範囲.txt商品To.Text) >= 9999999999999 Then
                 Else
-                    .gPara基本(C_得意先).blnWhereFlag = True
-                    .gPara基本(C_得意先).lngFrom = CLng(gFrmプリント範囲.txt商品From.Text)
-                    .gPara基本(C_得意先).lngTo = CLng(gFrmプリント範囲.txt商品To.Text)
+                    .gPara基本(10).blnWhereFlag = True
+                    .gPara基本(10).lngFrom = CLng(gFrmプリント範囲.txt商品From.Text)
+                    .gPara基本(10).lngTo = CLng(gFrmプリント範囲.txt商品To.Text)
                 End If
             End If
             ''担当者
             If gudt項目Data(C_担当者).mintFlag = 1 Then
                 If CLng(gFrmプリント範囲.txt担当者From.Text) = 0 And CLng(gFrmプリント範囲.txt担当者To.Text) >= 9999999999999 Then
                 Else
-                    .gPara基本(C_担当者).blnWhereFlag = True
-                    .gPara基本(C_担当者).lngFrom = CLng(gFrmプリント範囲.txt担当者From.Text)
-                    .gPara基本(C_担当者).lngTo = CLng(gFrmプリント範囲.txt担当者To.Text)
+                    .gPara基本(11).blnWhereFlag = True
+                    .gPara基本(11).lngFrom = CLng(gFrmプリント範囲.txt担当者From.Text)
+                    .gPara基本(11).lngTo = CLng(gFrmプリント範囲.txt担当者To.Text)
                 End If
             End If
 
@@ -249,7 +249,7 @@ Partial Public Class mFrmMT1052
             End If
 
             ''委託
-            If gudt項目Data(13).mintFlag = 1 Then
+            If gudt項目Data(C_委託).mintFlag = 1 Then
                 ' Only a To of exactly 999999999 counts as the full range; a larger To still sets
                 ' the condition.
                 If CLng(gFrmプリント範囲.txt委託From.Text) = 0 And CLng(gFrmプリント範囲.txt委託To.Text) = 999999999 Then

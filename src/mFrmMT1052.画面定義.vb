@@ -99,8 +99,8 @@ Partial Public Class mFrmMT1052
 
 #Region "Xml画面定義ファイル読込処理"
     ''' <summary>
-    ''' Each string goes to a fixed slot of gudt項目Data, 0 to 15. Slots 10, 11 and 14 come from the
-    ''' constants and the rest are literals, so changing a constant moves that item.
+    ''' Each string goes to its item's slot of gudt項目Data: 0 for the title, then the item numbers
+    ''' C_店舗 (1) to C_レジ (15).
     ''' </summary>
     Private Sub subXml_to_項目Data()
         Dim strData() As String
@@ -117,41 +117,41 @@ Partial Public Class mFrmMT1052
 
         '項目設定(店舗)
         strData = Split(mXml画面定義.Xml店舗, ",")
-        sub各項目定義変換処理(strData, 1)
+        sub各項目定義変換処理(strData, C_店舗)
 
         '項目設定(基準年月)
         strData = Split(mXml画面定義.Xml年月, ",")
-        sub各項目定義変換処理(strData, 2)
+        sub各項目定義変換処理(strData, C_年月)
 
         '項目設定(基準日付)
         strData = Split(mXml画面定義.Xml日付, ",")
-        sub各項目定義変換処理(strData, 3)
+        sub各項目定義変換処理(strData, C_日付)
 
         '項目設定(大分類)
         strData = Split(mXml画面定義.Xml大分類, ",")
-        sub各項目定義変換処理(strData, 4)
+        sub各項目定義変換処理(strData, C_大分)
 
         '項目設定(分類)
         strData = Split(mXml画面定義.Xml分類, ",")
-        sub各項目定義変換処理(strData, 5)
+        sub各項目定義変換処理(strData, C_分類)
 
         '項目設定(部門)
         strData = Split(mXml画面定義.Xml部門, ",")
-        sub各項目定義変換処理(strData, 6)
+        sub各項目定義変換処理(strData, C_部門)
 
         '項目設定(仕入先)
         strData = Split(mXml画面定義.Xml仕入先, ",")
-        sub各項目定義変換処理(strData, 7)
+        sub各項目定義変換処理(strData, C_仕入先)
 
 
         '項目設定(メーカー)
         strData = Split(mXml画面定義.Xmlメーカー, ",")
-        sub各項目定義変換処理(strData, 8)
+        sub各項目定義変換処理(strData, C_メーカー)
 
 
         '項目設定(商品)
         strData = Split(mXml画面定義.Xml商品, ",")
-        sub各項目定義変換処理(strData, 9)
+        sub各項目定義変換処理(strData, C_商品)
 
 
         '項目設定(得意先)
@@ -165,11 +165,11 @@ Partial Public Class mFrmMT1052
 
         '項目設定(クラス)
         strData = Split(mXml画面定義.Xmlクラス, ",")
-        sub各項目定義変換処理(strData, 12)
+        sub各項目定義変換処理(strData, C_クラス)
 
         '項目設定(委託)
         strData = Split(mXml画面定義.Xml委託, ",")
-        sub各項目定義変換処理(strData, 13)
+        sub各項目定義変換処理(strData, C_委託)
 
 
         'XML読込（レポート）設定
@@ -179,39 +179,39 @@ Partial Public Class mFrmMT1052
 
         'XML読込（レジ番号）設定
         strData = Split(mXml画面定義.Xmlレジ, ",")
-        sub各項目定義変換処理(strData, 15)
+        sub各項目定義変換処理(strData, C_レジ)
 
 
         'チェックボックス設定
         strData = Split(mXml画面定義.Xmlチェック1, ",")
-        subチェックボックス定義変換処理(strData, 1)
+        subチェックボックス定義変換処理(strData, C_チェック1)
 
         strData = Split(mXml画面定義.Xmlチェック2, ",")
-        subチェックボックス定義変換処理(strData, 2)
+        subチェックボックス定義変換処理(strData, C_チェック2)
 
 
         'ラジオボタン設定
         strData = Split(mXml画面定義.Xmlラジオ1, ",")
-        subラジオボックス定義変換処理(strData, 1)
+        subラジオボックス定義変換処理(strData, C_ラジオ1)
 
         strData = Split(mXml画面定義.Xmlラジオ2, ",")
-        subラジオボックス定義変換処理(strData, 2)
+        subラジオボックス定義変換処理(strData, C_ラジオ2)
 
 
         '帳票ヘッダー１
         strData = Split(mXml画面定義.Xml帳票ヘッダーA, ",")
-        sub帳票ヘッダー項目定義変換処理(strData, 1)
+        sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー1)
 
         '帳票ヘッダー２
         strData = Split(mXml画面定義.Xml帳票ヘッダーB, ",")
-        sub帳票ヘッダー項目定義変換処理(strData, 2)
+        sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー2)
         '帳票ヘッダー３
         strData = Split(mXml画面定義.Xml帳票ヘッダーC, ",")
-        sub帳票ヘッダー項目定義変換処理(strData, 3)
+        sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー3)
 
         '帳票ヘッダー４
         strData = Split(mXml画面定義.Xml帳票ヘッダーD, ",")
-        sub帳票ヘッダー項目定義変換処理(strData, 4)
+        sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー4)
 
         'プリンター名称
         gstrPrinterNm = mXml画面定義.Xmlプリンター
@@ -273,16 +273,16 @@ Partial Public Class mFrmMT1052
             .mstrHeaderNm7 = strData(7)
             .mstrHeaderNm8 = strData(8)
             .mstrHeaderNm9 = strData(9)
-            .mstrHeaderNm10 = strData(C_得意先)
+            .mstrHeaderNm10 = strData(10)
 
-            .mstrHeaderNm11 = strData(C_担当者)
+            .mstrHeaderNm11 = strData(11)
             .mstrHeaderNm12 = strData(12)
             .mstrHeaderNm13 = strData(13)
-            .mstrHeaderNm14 = strData(C_レポート)
-            .mstrHeaderNm15 = strData(C_レジ)
+            .mstrHeaderNm14 = strData(14)
+            .mstrHeaderNm15 = strData(15)
 
             .mstrHeaderNm16 = strData(16)
-            .mstrHeaderNm17 = strData(C_F設定)
+            .mstrHeaderNm17 = strData(17)
             .mstrHeaderNm18 = strData(18)
             .mstrHeaderNm19 = strData(19)
             .mstrHeaderNm20 = strData(20)
@@ -325,14 +325,14 @@ Partial Public Class mFrmMT1052
             .mblnchkNm1Flag = strData(7)              '使用有無
             .mintchkNm1_X = strData(8)                '位置
             .mintchkNm1_Y = strData(9)
-            .mstrchkNm1 = strData(C_得意先)               '項目名
-            .mblnchkNm2Flag = strData(C_担当者)          '使用有無
+            .mstrchkNm1 = strData(10)               '項目名
+            .mblnchkNm2Flag = strData(11)          '使用有無
             .mintchkNm2_X = strData(12)              '位置
             .mintchkNm2_Y = strData(13)
-            .mstrchkNm2 = strData(C_レポート)               '項目名
-            .mblnchkNm3Flag = strData(C_レジ)         '使用有無
+            .mstrchkNm2 = strData(14)               '項目名
+            .mblnchkNm3Flag = strData(15)         '使用有無
             .mintchkNm3_X = strData(16)               '位置
-            .mintchkNm3_Y = strData(C_F設定)
+            .mintchkNm3_Y = strData(17)
             .mstrchkNm3 = strData(18)                   '項目名
             .mblnchkNm4Flag = strData(19)            '使用有無
             .mintchkNm4_X = strData(20)              '位置
@@ -368,14 +368,14 @@ Partial Public Class mFrmMT1052
             .mblnchkNm1Flag = strData(7)              '使用有無
             .mintchkNm1_X = strData(8)                '位置
             .mintchkNm1_Y = strData(9)
-            .mstrchkNm1 = strData(C_得意先)               '項目名
-            .mblnchkNm2Flag = strData(C_担当者)          '使用有無
+            .mstrchkNm1 = strData(10)               '項目名
+            .mblnchkNm2Flag = strData(11)          '使用有無
             .mintchkNm2_X = strData(12)              '位置
             .mintchkNm2_Y = strData(13)
-            .mstrchkNm2 = strData(C_レポート)               '項目名
-            .mblnchkNm3Flag = strData(C_レジ)         '使用有無
+            .mstrchkNm2 = strData(14)               '項目名
+            .mblnchkNm3Flag = strData(15)         '使用有無
             .mintchkNm3_X = strData(16)               '位置
-            .mintchkNm3_Y = strData(C_F設定)
+            .mintchkNm3_Y = strData(17)
             .mstrchkNm3 = strData(18)                   '項目名
             .mblnchkNm4Flag = strData(19)            '使用有無
             .mintchkNm4_X = strData(20)              '位置
@@ -412,18 +412,18 @@ Partial Public Class mFrmMT1052
             .mintTabStop = strData(7)
             .mintHome = strData(8)
             .mintOrder = strData(9)
-            .mintNoteFlag = strData(C_得意先)
-            .mstrNoteContents = strData(C_担当者)
+            .mintNoteFlag = strData(10)
+            .mstrNoteContents = strData(11)
 
             .mintToTxtFlag = strData(12)
             ' Held as Long because the range can exceed Integer: 商品 and 得意先 use 0999999999999,
             ' i.e. 999,999,999,999.
             .mlngInitFrom = strData(13)
-            .mlngInitTo = strData(C_レポート)
-            .mintNnsMaxByte = strData(C_レジ)
+            .mlngInitTo = strData(14)
+            .mintNnsMaxByte = strData(15)
             .mintCopyFlag = strData(16)
 
-            .mstrMemo1 = strData(C_F設定)
+            .mstrMemo1 = strData(17)
             .mstrMemo2 = strData(18)
         End With
 

@@ -2,9 +2,7 @@ Partial Public Class mFrmMT1052
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Type codes passed to subdtbData_To_dtbMain_Syori and on to subRowData_Syori, alongside 1 to
-    ''' 9 and 13. Keep them distinct from those labels, because Select Case runs only the first
-    ''' matching Case.
+    ''' Item numbers of 得意先 and 担当者 in gudt項目Data.
     ''' </summary>
     Private Const C_得意先 As Integer = 10
     Private Const C_担当者 As Integer = 11
@@ -300,13 +298,13 @@ Partial Public Class mFrmMT1052
                     For i As Integer = 0 To .gudtOutTable_1.Rows.Count - 1
                         Call subRowData_Syori(9, .gudtOutTable_1.Rows(i))
                     Next i
-                Case C_得意先
+                Case 10
                     For i As Integer = 0 To .gudtOutTable_1.Rows.Count - 1
-                        Call subRowData_Syori(C_得意先, .gudtOutTable_1.Rows(i))
+                        Call subRowData_Syori(10, .gudtOutTable_1.Rows(i))
                     Next i
-                Case C_担当者
+                Case 11
                     For i As Integer = 0 To .gudtOutTable_1.Rows.Count - 1
-                        Call subRowData_Syori(C_担当者, .gudtOutTable_1.Rows(i))
+                        Call subRowData_Syori(11, .gudtOutTable_1.Rows(i))
                     Next i
                 Case 13
                     For i As Integer = 0 To .gudtOutTable_1.Rows.Count - 1
