@@ -708,8 +708,6 @@ Public Class RptMT1052_Out
     ''' </summary>
     ''' -----------------------------------------------------------------------------
     Private Sub RptMT1052_Out2_FetchData(ByVal sender As System.Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
-        Dim intCol As Integer = gdtbMain.Columns.Count
-        Dim mintTmp As Integer = 0
         Dim mdc売上データ As Decimal = 0
         Dim mdc会員数データ As Decimal = 0
         Dim keyValue(1) As Object
@@ -717,9 +715,6 @@ Public Class RptMT1052_Out
         Dim dr As DataRow
 
         ' 現在処理中のデータ(Detail)
-
-        mdc売上データ = 0
-        mdc会員数データ = 0
 
         mdc売上データ = 0
         mdc会員数データ = 0
@@ -1170,14 +1165,12 @@ Public Class RptMT1052_Out
     Private Function fnc月取得(ByVal dtmDate As Date, ByVal intMonth As Integer) As Integer
 
         Dim dtm月 As Date
-        Dim int月 As Integer
 
         ' AddMonths keeps the day where it can and clamps it to the last day of a shorter month.
         ' Only the month part is used afterwards.
         dtm月 = dtmDate.AddMonths(intMonth)
         ' The month is taken from the Date itself, whatever the machine's short date format.
-        int月 = dtm月.Month
-        Return int月
+        Return dtm月.Month
     End Function
 
     ''' <summary>
@@ -1597,7 +1590,6 @@ Public Class RptMT1052_Out
         Dim keyValue(1) As Object
         Dim dr As DataRow
         Dim mdc会員数データ As Decimal = 0
-        mdc会員数データ = 0
 
         '-------------------------------店舗小計----------------------------------------------------------------------
         ' The engine has already fetched the next store's row when the store ends, so the store is

@@ -8,7 +8,6 @@ Partial Public Class mFrmMT1052
     Private Function fncCSV_Write_Item() As Boolean
 
         Dim inti As Integer
-        Dim intColCount As Integer
 
         Dim wstr As String
 
@@ -19,17 +18,11 @@ Partial Public Class mFrmMT1052
         Dim prmSei As Decimal
         Dim prmKcn As Decimal
 
-        Dim drwCODE() As DataRow
-
         Dim key(1) As Object
         Dim keyKcn(1) As Object
 
         Dim drwSei As DataRow
         Dim drwKcn As DataRow
-        intColCount = gdtbMain.Columns.Count
-
-        prmSei = 0
-        prmKcn = 0
 
         prmSei = 0
         prmKcn = 0

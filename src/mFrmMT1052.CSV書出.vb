@@ -7,7 +7,6 @@ Partial Public Class mFrmMT1052
 
     Private Sub subＣＳＶ書出処理()
 
-        Dim strChk As String
         Dim intChk As Integer
 
         With gobjCommDB
@@ -51,7 +50,6 @@ Partial Public Class mFrmMT1052
         gobjCommDB.pfcCSV_Write_Main()
 
         'CSV書出し完了時処理
-        strChk = gobjCommDB.mstrCSV_Write_File_Name
         intChk = gobjCommDB.mintCSV_Write_Status
 
         ' Only status 0 writes the file contents. Statuses 1, 2 and any other value each show

@@ -74,18 +74,11 @@ Partial Public Class mFrmMT1052
         ' through subdtbData_To_dtbR_Kyaku_Syori, then sub客数取得_Main runs, then the detail dialog's
         ' data goes through subdtbData_To_dtbMain_Syori. Changing one number without its partner
         ' mixes periods.
-        Dim frmF As Frm集計合計.mFrm集計合計
-        ' frmF is only another reference to the shared gFrm集計合計, and every period reuses that same
-        ' form object. Setting the local variable to Nothing below does not release or reset the
-        ' form.
-        frmF = gFrm集計合計
         ' The range is read from gobj日付管理 after this period's date call, and it has to be set
         ' before ShowDialog so the dialog receives this period's dates.
-        frmF.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmF.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmF.ShowDialog()
-        ' Only the local reference is cleared; gFrm集計合計 keeps the form for the next period.
-        frmF = Nothing
+        gFrm集計合計.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計合計.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計合計.ShowDialog()
 
         '客数データを加工(「本日のお客様」のDataを、データテーブル(gdtbMain)に、移し変える処理）
         Call subdtbData_To_dtbR_Kyaku_Syori(1)
@@ -124,17 +117,14 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 6   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmM As Frm集計明細.mFrm集計明細
-        frmM = gFrm集計明細
-        frmM.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmM.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmM.ShowDialog()
+        gFrm集計明細.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計明細.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計明細.ShowDialog()
         ' The count is taken right after ShowDialog returns, before the next period reuses the
         ' same form, so each period's detail rows are counted once. Example: 3 rows for offset -1
         ' and none elsewhere gives a total of 3, and no warning is shown.
-        mdecRec_Cnt = mdecRec_Cnt + frmM.gudtOutTable_1.Rows.Count
+        mdecRec_Cnt = mdecRec_Cnt + gFrm集計明細.gudtOutTable_1.Rows.Count
 
-        frmM = Nothing
         Call subdtbData_To_dtbMain_Syori(1)
 
         '-------  「本日のお客様」部分の先週の集計 -------
@@ -149,12 +139,9 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 8   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmN1 As Frm集計合計.mFrm集計合計
-        frmN1 = gFrm集計合計
-        frmN1.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmN1.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmN1.ShowDialog()
-        frmN1 = Nothing
+        gFrm集計合計.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計合計.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計合計.ShowDialog()
 
         '客数データを加工(「本日のお客様」のDataを、データテーブル(gdtbMain)に、移し変える処理）
         Call subdtbData_To_dtbR_Kyaku_Syori(2)
@@ -191,14 +178,11 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 12   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmM1 As Frm集計明細.mFrm集計明細
-        frmM1 = gFrm集計明細
-        frmM1.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmM1.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmM1.ShowDialog()
-        mdecRec_Cnt = mdecRec_Cnt + frmM1.gudtOutTable_1.Rows.Count
+        gFrm集計明細.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計明細.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計明細.ShowDialog()
+        mdecRec_Cnt = mdecRec_Cnt + gFrm集計明細.gudtOutTable_1.Rows.Count
 
-        frmM1 = Nothing
         Call subdtbData_To_dtbMain_Syori(2)
 
         '-------  「本日のお客様」部分の先々週の集計 -------
@@ -213,12 +197,9 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 14   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmN As Frm集計合計.mFrm集計合計
-        frmN = gFrm集計合計
-        frmN.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmN.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmN.ShowDialog()
-        frmN = Nothing
+        gFrm集計合計.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計合計.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計合計.ShowDialog()
 
         '客数データを加工(「本日のお客様」のDataを、データテーブル(gdtbMain)に、移し変える処理）
         Call subdtbData_To_dtbR_Kyaku_Syori(3)
@@ -254,13 +235,10 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 18   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmM2 As Frm集計明細.mFrm集計明細
-        frmM2 = gFrm集計明細
-        frmM2.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmM2.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmM2.ShowDialog()
-        mdecRec_Cnt = mdecRec_Cnt + frmM2.gudtOutTable_1.Rows.Count
-        frmM2 = Nothing
+        gFrm集計明細.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計明細.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計明細.ShowDialog()
+        mdecRec_Cnt = mdecRec_Cnt + gFrm集計明細.gudtOutTable_1.Rows.Count
         Call subdtbData_To_dtbMain_Syori(3)
 
         '-------  「本日のお客様」部分の３週間前の集計 -------
@@ -275,12 +253,9 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 20   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmO As Frm集計合計.mFrm集計合計
-        frmO = gFrm集計合計
-        frmO.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmO.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmO.ShowDialog()
-        frmO = Nothing
+        gFrm集計合計.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計合計.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計合計.ShowDialog()
 
         '客数データを加工(「本日のお客様」のDataを、データテーブル(gdtbMain)に、移し変える処理）
         Call subdtbData_To_dtbR_Kyaku_Syori(4)
@@ -318,13 +293,10 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 24   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmM3 As Frm集計明細.mFrm集計明細
-        frmM3 = gFrm集計明細
-        frmM3.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmM3.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmM3.ShowDialog()
-        mdecRec_Cnt = mdecRec_Cnt + frmM3.gudtOutTable_1.Rows.Count
-        frmM3 = Nothing
+        gFrm集計明細.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計明細.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計明細.ShowDialog()
+        mdecRec_Cnt = mdecRec_Cnt + gFrm集計明細.gudtOutTable_1.Rows.Count
 
         Call subdtbData_To_dtbMain_Syori(4)
 
@@ -340,12 +312,9 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 26   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmO1 As Frm集計合計.mFrm集計合計
-        frmO1 = gFrm集計合計
-        frmO1.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmO1.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmO1.ShowDialog()
-        frmO1 = Nothing
+        gFrm集計合計.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計合計.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計合計.ShowDialog()
 
         '客数データを加工(「本日のお客様」のDataを、データテーブル(gdtbMain)に、移し変える処理）
         Call subdtbData_To_dtbR_Kyaku_Syori(5)
@@ -382,13 +351,10 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 30   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmM4 As Frm集計明細.mFrm集計明細
-        frmM4 = gFrm集計明細
-        frmM4.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmM4.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmM4.ShowDialog()
-        mdecRec_Cnt = mdecRec_Cnt + frmM4.gudtOutTable_1.Rows.Count
-        frmM4 = Nothing
+        gFrm集計明細.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計明細.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計明細.ShowDialog()
+        mdecRec_Cnt = mdecRec_Cnt + gFrm集計明細.gudtOutTable_1.Rows.Count
         Call subdtbData_To_dtbMain_Syori(5)
 
         '-------  「本日のお客様」部分の５週間前の集計 -------
@@ -403,12 +369,9 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 32   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmQ As Frm集計合計.mFrm集計合計
-        frmQ = gFrm集計合計
-        frmQ.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmQ.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmQ.ShowDialog()
-        frmQ = Nothing
+        gFrm集計合計.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計合計.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計合計.ShowDialog()
 
         '客数データを加工(「本日のお客様」のDataを、データテーブル(gdtbMain)に、移し変える処理）
         Call subdtbData_To_dtbR_Kyaku_Syori(6)
@@ -445,13 +408,10 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 36   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmM5 As Frm集計明細.mFrm集計明細
-        frmM5 = gFrm集計明細
-        frmM5.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmM5.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmM5.ShowDialog()
-        mdecRec_Cnt = mdecRec_Cnt + frmM5.gudtOutTable_1.Rows.Count
-        frmM5 = Nothing
+        gFrm集計明細.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計明細.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計明細.ShowDialog()
+        mdecRec_Cnt = mdecRec_Cnt + gFrm集計明細.gudtOutTable_1.Rows.Count
         Call subdtbData_To_dtbMain_Syori(6)
 
         '-------  「本日のお客様」部分の６週間前の集計 -------
@@ -466,12 +426,9 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 38   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmR As Frm集計合計.mFrm集計合計
-        frmR = gFrm集計合計
-        frmR.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmR.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmR.ShowDialog()
-        frmR = Nothing
+        gFrm集計合計.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計合計.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計合計.ShowDialog()
 
         '客数データを加工(「本日のお客様」のDataを、データテーブル(gdtbMain)に、移し変える処理）
         Call subdtbData_To_dtbR_Kyaku_Syori(7)
@@ -508,13 +465,10 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 42   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmM6 As Frm集計明細.mFrm集計明細
-        frmM6 = gFrm集計明細
-        frmM6.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmM6.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmM6.ShowDialog()
-        mdecRec_Cnt = mdecRec_Cnt + frmM6.gudtOutTable_1.Rows.Count
-        frmM6 = Nothing
+        gFrm集計明細.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計明細.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計明細.ShowDialog()
+        mdecRec_Cnt = mdecRec_Cnt + gFrm集計明細.gudtOutTable_1.Rows.Count
         Call subdtbData_To_dtbMain_Syori(7)
 
         '-------  「本日のお客様」部分の７週間前の集計 -------
@@ -529,12 +483,9 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 44   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmS As Frm集計合計.mFrm集計合計
-        frmS = gFrm集計合計
-        frmS.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmS.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmS.ShowDialog()
-        frmS = Nothing
+        gFrm集計合計.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計合計.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計合計.ShowDialog()
 
         '客数データを加工(「本日のお客様」のDataを、データテーブル(gdtbMain)に、移し変える処理）
         Call subdtbData_To_dtbR_Kyaku_Syori(8)
@@ -571,13 +522,10 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 48   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmM7 As Frm集計明細.mFrm集計明細
-        frmM7 = gFrm集計明細
-        frmM7.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmM7.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmM7.ShowDialog()
-        mdecRec_Cnt = mdecRec_Cnt + frmM7.gudtOutTable_1.Rows.Count
-        frmM7 = Nothing
+        gFrm集計明細.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計明細.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計明細.ShowDialog()
+        mdecRec_Cnt = mdecRec_Cnt + gFrm集計明細.gudtOutTable_1.Rows.Count
         Call subdtbData_To_dtbMain_Syori(8)
 
         '-------  「本日のお客様」部分の８週間前の集計 -------
@@ -592,12 +540,9 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 50   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmT As Frm集計合計.mFrm集計合計
-        frmT = gFrm集計合計
-        frmT.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmT.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmT.ShowDialog()
-        frmT = Nothing
+        gFrm集計合計.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計合計.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計合計.ShowDialog()
 
         '客数データを加工(「本日のお客様」のDataを、データテーブル(gdtbMain)に、移し変える処理）
         Call subdtbData_To_dtbR_Kyaku_Syori(9)
@@ -634,13 +579,10 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 54   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmM8 As Frm集計明細.mFrm集計明細
-        frmM8 = gFrm集計明細
-        frmM8.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmM8.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmM8.ShowDialog()
-        mdecRec_Cnt = mdecRec_Cnt + frmM8.gudtOutTable_1.Rows.Count
-        frmM8 = Nothing
+        gFrm集計明細.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計明細.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計明細.ShowDialog()
+        mdecRec_Cnt = mdecRec_Cnt + gFrm集計明細.gudtOutTable_1.Rows.Count
         Call subdtbData_To_dtbMain_Syori(9)
 
         '-------  「本日のお客様」部分の９週間前の集計 -------
@@ -655,12 +597,9 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 56   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmU As Frm集計合計.mFrm集計合計
-        frmU = gFrm集計合計
-        frmU.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmU.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmU.ShowDialog()
-        frmU = Nothing
+        gFrm集計合計.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計合計.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計合計.ShowDialog()
 
         '客数データを加工(「本日のお客様」のDataを、データテーブル(gdtbMain)に、移し変える処理）
         Call subdtbData_To_dtbR_Kyaku_Syori(10)
@@ -695,13 +634,10 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 60   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmM9 As Frm集計明細.mFrm集計明細
-        frmM9 = gFrm集計明細
-        frmM9.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmM9.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmM9.ShowDialog()
-        mdecRec_Cnt = mdecRec_Cnt + frmM9.gudtOutTable_1.Rows.Count
-        frmM9 = Nothing
+        gFrm集計明細.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計明細.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計明細.ShowDialog()
+        mdecRec_Cnt = mdecRec_Cnt + gFrm集計明細.gudtOutTable_1.Rows.Count
         ' Same slot 10 as the summary copy and sub客数取得_Main for this period.
         Call subdtbData_To_dtbMain_Syori(10)
 
@@ -717,12 +653,9 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 62   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmV As Frm集計合計.mFrm集計合計
-        frmV = gFrm集計合計
-        frmV.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmV.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmV.ShowDialog()
-        frmV = Nothing
+        gFrm集計合計.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計合計.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計合計.ShowDialog()
 
         '客数データを加工(「本日のお客様」のDataを、データテーブル(gdtbMain)に、移し変える処理）
         Call subdtbData_To_dtbR_Kyaku_Syori(11)
@@ -757,13 +690,10 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 66   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmM10 As Frm集計明細.mFrm集計明細
-        frmM10 = gFrm集計明細
-        frmM10.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmM10.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmM10.ShowDialog()
-        mdecRec_Cnt = mdecRec_Cnt + frmM10.gudtOutTable_1.Rows.Count
-        frmM10 = Nothing
+        gFrm集計明細.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計明細.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計明細.ShowDialog()
+        mdecRec_Cnt = mdecRec_Cnt + gFrm集計明細.gudtOutTable_1.Rows.Count
         ' Same slot 11 as the other two steps of the offset -11 period.
         Call subdtbData_To_dtbMain_Syori(11)
 
@@ -780,12 +710,9 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 68   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmW As Frm集計合計.mFrm集計合計
-        frmW = gFrm集計合計
-        frmW.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmW.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmW.ShowDialog()
-        frmW = Nothing
+        gFrm集計合計.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計合計.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計合計.ShowDialog()
 
         '客数データを加工(「本日のお客様」のDataを、データテーブル(gdtbMain)に、移し変える処理）
         Call subdtbData_To_dtbR_Kyaku_Syori(13)
@@ -822,13 +749,10 @@ Partial Public Class mFrmMT1052
         '進捗度再設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 72   'プログレスバーカウント
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)    '進捗状況表示
-        Dim frmM11 As Frm集計明細.mFrm集計明細
-        frmM11 = gFrm集計明細
-        frmM11.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
-        frmM11.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
-        frmM11.ShowDialog()
-        mdecRec_Cnt = mdecRec_Cnt + frmM11.gudtOutTable_1.Rows.Count
-        frmM11 = Nothing
+        gFrm集計明細.gPara基本(1).lngFrom = gobj日付管理.mintStart月日付
+        gFrm集計明細.gPara基本(1).lngTo = gobj日付管理.mintEnd月日付
+        gFrm集計明細.ShowDialog()
+        mdecRec_Cnt = mdecRec_Cnt + gFrm集計明細.gudtOutTable_1.Rows.Count
         Call subdtbData_To_dtbMain_Syori(13)
 
         '進捗度再設定

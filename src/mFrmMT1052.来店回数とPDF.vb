@@ -301,7 +301,6 @@ Partial Public Class mFrmMT1052
 
         gobjCommDB.pfcCSV_Write_Main()
 
-        Dim strFilename As String = gobjCommDB.mstrCSV_Write_File_Name
         Dim intStatus As Integer = gobjCommDB.mintCSV_Write_Status
 
         Select Case intStatus

@@ -173,7 +173,7 @@ Public Class mFrmRptPrint
         frm = New System.Windows.Forms.PrintDialog()
 
         '/// インスタンスの設定
-        frm.Document = CType(Viewer1.Document.Printer, Printing.PrintDocument)
+        frm.Document = Viewer1.Document.Printer
         frm.AllowPrintToFile = False
         ' A page range is offered only for more than one page, preset to all pages.
         If 1 < Viewer1.Document.Pages.Count Then
