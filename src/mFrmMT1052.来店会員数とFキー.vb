@@ -1,6 +1,4 @@
 Imports System.Data
-Imports System.Data.OracleClient
-Imports ActiveReports
 
 Partial Public Class mFrmMT1052
     Inherits System.Windows.Forms.Form
