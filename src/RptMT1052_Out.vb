@@ -8,19 +8,19 @@ Public Class RptMT1052_Out
     ''' </summary>
     Private mintI As Integer = 0
     ''' <summary>
-    ''' i counts detail rows for the alternating background. DataInitialize sets it to 0, and so
-    ''' does every store group footer, so each store's first detail row is shaded.
+    ''' mintDetailRow counts detail rows for the alternating background. DataInitialize sets it to 0,
+    ''' and so does every store group footer, so each store's first detail row is shaded.
     ''' </summary>
-    Private i As Integer = 1
+    Private mintDetailRow As Integer = 1
     Private mintGyo As Integer
     Private mintDataMax As Integer
     ''' <summary>
-    ''' mintDitailMax is read from gdtbMain when the report object is constructed, not when it runs.
+    ''' mintDetailMax is read from gdtbMain when the report object is constructed, not when it runs.
     ''' gdtbMain must already hold every row before New is called. Rows added afterwards are never
     ''' fetched, because FetchData ends the data on this count and the progress total is taken from
     ''' it.
     ''' </summary>
-    Private mintDitailMax As Integer = gdtbMain.Rows.Count
+    Private mintDetailMax As Integer = gdtbMain.Rows.Count
     Private mintMaxPage As Integer
     Private mintPage As Integer
     Private mbln1LinePrint As Boolean
@@ -682,7 +682,7 @@ Public Class RptMT1052_Out
         '-----------------------
         'ローカル変数初期化
         '------------------------
-        i = 0
+        mintDetailRow = 0
         mintPage = 0
         mintGyo = 0
         mbln1LinePrint = True
@@ -699,7 +699,7 @@ Public Class RptMT1052_Out
         Me.Fields("DATE").Value = Format(Now, "印字日時 : yyyy年MM月dd日 HH:mm:ss")
         ' Element 0 of the progress array holds the total row count. FetchData updates element 1
         ' with the rows fetched so far.
-        gcntFP.mcntFPintPbar(0) = mintDitailMax
+        gcntFP.mcntFPintPbar(0) = mintDetailMax
     End Sub
 
     ''' -----------------------------------------------------------------------------
@@ -707,8 +707,8 @@ Public Class RptMT1052_Out
     ''' 帳票データのデータを取得します.
     ''' </summary>
     ''' -----------------------------------------------------------------------------
-    Private Sub RptMT1052_Out2_FetchData(ByVal sender As System.Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
-        Dim mdc売上データ As Decimal = 0
+    Private Sub RptMT1052_Out_FetchData(ByVal sender As System.Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
+        Dim mdc来店回数データ As Decimal = 0
         Dim mdc会員数データ As Decimal = 0
         Dim keyValue(1) As Object
         Dim tenpoKey(1) As Object
@@ -716,12 +716,12 @@ Public Class RptMT1052_Out
 
         ' 現在処理中のデータ(Detail)
 
-        mdc売上データ = 0
+        mdc来店回数データ = 0
         mdc会員数データ = 0
 
         ' The data ends after the last row counted at construction. An empty gdtbMain ends it on
         ' the first call, and then no detail rows print.
-        If mintI > (mintDitailMax - 1) Then
+        If mintI > (mintDetailMax - 1) Then
             eArgs.EOF = True
             Exit Sub
         End If
@@ -782,10 +782,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             Me.Fields("KAI_11").Value = Format(0, "###,###,##0")
-            mdc売上データ = mdc売上データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             Me.Fields("KAI_11").Value = Format(dr("M_KYAKU_11"), "###,###,##0")
-            mdc売上データ = mdc売上データ + CDec(dr("M_KYAKU_11"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_11"))
         End If
 
 
@@ -808,10 +808,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             Me.Fields("KAI_10").Value = Format(0, "###,###,##0")
-            mdc売上データ = mdc売上データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             Me.Fields("KAI_10").Value = Format(dr("M_KYAKU_10"), "###,###,##0")
-            mdc売上データ = mdc売上データ + CDec(dr("M_KYAKU_10"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_10"))
         End If
 
         Me.Fields("T_MEM_9").Value = Format(mRow_Main("M_T_MEM_9"), "###,###,##0")
@@ -833,10 +833,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             Me.Fields("KAI_9").Value = Format(0, "###,###,##0")
-            mdc売上データ = mdc売上データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             Me.Fields("KAI_9").Value = Format(dr("M_KYAKU_9"), "###,###,##0")
-            mdc売上データ = mdc売上データ + CDec(dr("M_KYAKU_9"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_9"))
         End If
 
         Me.Fields("T_MEM_8").Value = Format(mRow_Main("M_T_MEM_8"), "###,###,##0")
@@ -858,10 +858,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             Me.Fields("KAI_8").Value = Format(0, "###,###,##0")
-            mdc売上データ = mdc売上データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             Me.Fields("KAI_8").Value = Format(dr("M_KYAKU_8"), "###,###,##0")
-            mdc売上データ = mdc売上データ + CDec(dr("M_KYAKU_8"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_8"))
         End If
 
         Me.Fields("T_MEM_7").Value = Format(mRow_Main("M_T_MEM_7"), "###,###,##0")
@@ -883,10 +883,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             Me.Fields("KAI_7").Value = Format(0, "###,###,##0")
-            mdc売上データ = mdc売上データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             Me.Fields("KAI_7").Value = Format(dr("M_KYAKU_7"), "###,###,##0")
-            mdc売上データ = mdc売上データ + CDec(dr("M_KYAKU_7"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_7"))
         End If
 
         Me.Fields("T_MEM_6").Value = Format(mRow_Main("M_T_MEM_6"), "###,###,##0")
@@ -908,10 +908,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             Me.Fields("KAI_6").Value = Format(0, "###,###,##0")
-            mdc売上データ = mdc売上データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             Me.Fields("KAI_6").Value = Format(dr("M_KYAKU_6"), "###,###,##0")
-            mdc売上データ = mdc売上データ + CDec(dr("M_KYAKU_6"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_6"))
         End If
 
         Me.Fields("T_MEM_5").Value = Format(mRow_Main("M_T_MEM_5"), "###,###,##0")
@@ -933,10 +933,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             Me.Fields("KAI_5").Value = Format(0, "###,###,##0")
-            mdc売上データ = mdc売上データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             Me.Fields("KAI_5").Value = Format(dr("M_KYAKU_5"), "###,###,##0")
-            mdc売上データ = mdc売上データ + CDec(dr("M_KYAKU_5"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_5"))
         End If
 
         Me.Fields("T_MEM_4").Value = Format(mRow_Main("M_T_MEM_4"), "###,###,##0")
@@ -958,10 +958,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             Me.Fields("KAI_4").Value = Format(0, "###,###,##0")
-            mdc売上データ = mdc売上データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             Me.Fields("KAI_4").Value = Format(dr("M_KYAKU_4"), "###,###,##0")
-            mdc売上データ = mdc売上データ + CDec(dr("M_KYAKU_4"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_4"))
         End If
 
         Me.Fields("T_MEM_3").Value = Format(mRow_Main("M_T_MEM_3"), "###,###,##0")
@@ -983,10 +983,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             Me.Fields("KAI_3").Value = Format(0, "###,###,##0")
-            mdc売上データ = mdc売上データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             Me.Fields("KAI_3").Value = Format(dr("M_KYAKU_3"), "###,###,##0")
-            mdc売上データ = mdc売上データ + CDec(dr("M_KYAKU_3"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_3"))
         End If
 
         Me.Fields("T_MEM_2").Value = Format(mRow_Main("M_T_MEM_2"), "###,###,##0")
@@ -1008,10 +1008,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             Me.Fields("KAI_2").Value = Format(0, "###,###,##0")
-            mdc売上データ = mdc売上データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             Me.Fields("KAI_2").Value = Format(dr("M_KYAKU_2"), "###,###,##0")
-            mdc売上データ = mdc売上データ + CDec(dr("M_KYAKU_2"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_2"))
         End If
 
         Me.Fields("T_MEM_1").Value = Format(mRow_Main("M_T_MEM_1"), "###,###,##0")
@@ -1033,10 +1033,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             Me.Fields("KAI_1").Value = Format(0, "###,###,##0")
-            mdc売上データ = mdc売上データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             Me.Fields("KAI_1").Value = Format(dr("M_KYAKU_1"), "###,###,##0")
-            mdc売上データ = mdc売上データ + CDec(dr("M_KYAKU_1"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_1"))
         End If
 
         ' The column with no suffix is the twelfth month in every group. Together with the
@@ -1060,10 +1060,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             Me.Fields("KAI").Value = Format(0, "###,###,##0")
-            mdc売上データ = mdc売上データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             Me.Fields("KAI").Value = Format(dr("M_KYAKU"), "###,###,##0")
-            mdc売上データ = mdc売上データ + CDec(dr("M_KYAKU"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU"))
         End If
 
         ' The twelve registered member columns are summed directly from the main row. CDec throws
@@ -1114,14 +1114,14 @@ Public Class RptMT1052_Out
                    + CDec(mRow_Main("M_KOSU_2")) _
                    + CDec(mRow_Main("M_KOSU_1")) _
                    + CDec(mRow_Main("M_KOSU")), "###,###,##0")
-        ' KAI_SUM is the running total mdc売上データ, which holds the twelve M_KYAKU values from
-        ' gdtbKyaku and not sales figures. A missing gdtbKyaku row makes the sum 0.
-        Me.Fields("KAI_SUM").Value = Format(mdc売上データ, "###,###,##0")
+        ' KAI_SUM is the running total mdc来店回数データ of the twelve M_KYAKU values from
+        ' gdtbKyaku. A missing gdtbKyaku row makes the sum 0.
+        Me.Fields("KAI_SUM").Value = Format(mdc来店回数データ, "###,###,##0")
 
         ' The cursor moves forward only after every field is set. An exception anywhere above
         ' leaves mintI pointing at the same row.
         mintI = mintI + 1
-        ' The progress count is the number of rows fetched so far, from 1 up to mintDitailMax.
+        ' The progress count is the number of rows fetched so far, from 1 up to mintDetailMax.
         gcntFP.mcntFPintPbar(1) = mintI
 
         ' Progress is shown again after every fetched row.
@@ -1141,18 +1141,18 @@ Public Class RptMT1052_Out
         '-----------------------------------------
         Dim col As System.Drawing.Color
 
-        ' An even i paints the row Gainsboro. Because i is 0 at the start of each store group,
-        ' rows 1, 3, 5 and so on of the group are shaded.
-        If i Mod 2 = 0 Then
+        ' An even mintDetailRow paints the row Gainsboro. Because mintDetailRow is 0 at the start of
+        ' each store group, rows 1, 3, 5 and so on of the group are shaded.
+        If mintDetailRow Mod 2 = 0 Then
             Me.Detail.BackColor = System.Drawing.Color.Gainsboro
         Else
             ' col is never assigned, so it holds the default Color value, Color.Empty, and
             ' unshaded rows get no background color.
             Me.Detail.BackColor = col
         End If
-        ' i counts across the whole group. Only DataInitialize and the store footer set it back to
-        ' 0.
-        i = i + 1
+        ' mintDetailRow counts across the whole group. Only DataInitialize and the store footer set it
+        ' back to 0.
+        mintDetailRow = mintDetailRow + 1
 
     End Sub
 
@@ -1583,13 +1583,13 @@ Public Class RptMT1052_Out
 
     ''' <summary>
     ''' Store subtotal footer. The visit counts for the store's district 99999 row are printed for
-    ''' each month, and their twelve-month sum is printed too. At the end i is set to 0 so that the
-    ''' next store's first detail row is shaded.
+    ''' each month, and their twelve-month sum is printed too. At the end mintDetailRow is set to 0 so
+    ''' that the next store's first detail row is shaded.
     ''' </summary>
     Private Sub GrpFTENPO_Format(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GrpFTENPO.Format
         Dim keyValue(1) As Object
         Dim dr As DataRow
-        Dim mdc会員数データ As Decimal = 0
+        Dim mdc来店回数データ As Decimal = 0
 
         '-------------------------------店舗小計----------------------------------------------------------------------
         ' The engine has already fetched the next store's row when the store ends, so the store is
@@ -1604,10 +1604,10 @@ Public Class RptMT1052_Out
         ' unchanged, so the whole footer can show zeros without an error.
         If dr Is Nothing Then
             txtTENPO_KAI_11.Text = Format(0, "###,###,##0")
-            mdc会員数データ = mdc会員数データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             txtTENPO_KAI_11.Text = Format(dr("M_KYAKU_11"), "###,###,##0")
-            mdc会員数データ = mdc会員数データ + CDec(dr("M_KYAKU_11"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_11"))
         End If
 
 
@@ -1616,10 +1616,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             txtTENPO_KAI_10.Text = Format(0, "###,###,##0")
-            mdc会員数データ = mdc会員数データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             txtTENPO_KAI_10.Text = Format(dr("M_KYAKU_10"), "###,###,##0")
-            mdc会員数データ = mdc会員数データ + CDec(dr("M_KYAKU_10"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_10"))
         End If
 
 
@@ -1628,10 +1628,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             txtTENPO_KAI_9.Text = Format(0, "###,###,##0")
-            mdc会員数データ = mdc会員数データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             txtTENPO_KAI_9.Text = Format(dr("M_KYAKU_9"), "###,###,##0")
-            mdc会員数データ = mdc会員数データ + CDec(dr("M_KYAKU_9"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_9"))
         End If
 
 
@@ -1640,10 +1640,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             txtTENPO_KAI_8.Text = Format(0, "###,###,##0")
-            mdc会員数データ = mdc会員数データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             txtTENPO_KAI_8.Text = Format(dr("M_KYAKU_8"), "###,###,##0")
-            mdc会員数データ = mdc会員数データ + CDec(dr("M_KYAKU_8"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_8"))
         End If
 
         keyValue(0) = CInt(Me.Fields("TENPO_KEY").Value)
@@ -1651,10 +1651,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             txtTENPO_KAI_7.Text = Format(0, "###,###,##0")
-            mdc会員数データ = mdc会員数データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             txtTENPO_KAI_7.Text = Format(dr("M_KYAKU_7"), "###,###,##0")
-            mdc会員数データ = mdc会員数データ + CDec(dr("M_KYAKU_7"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_7"))
         End If
 
         keyValue(0) = CInt(Me.Fields("TENPO_KEY").Value)
@@ -1662,10 +1662,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             txtTENPO_KAI_6.Text = Format(0, "###,###,##0")
-            mdc会員数データ = mdc会員数データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             txtTENPO_KAI_6.Text = Format(dr("M_KYAKU_6"), "###,###,##0")
-            mdc会員数データ = mdc会員数データ + CDec(dr("M_KYAKU_6"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_6"))
         End If
 
 
@@ -1674,10 +1674,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             txtTENPO_KAI_5.Text = Format(0, "###,###,##0")
-            mdc会員数データ = mdc会員数データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             txtTENPO_KAI_5.Text = Format(dr("M_KYAKU_5"), "###,###,##0")
-            mdc会員数データ = mdc会員数データ + CDec(dr("M_KYAKU_5"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_5"))
         End If
 
 
@@ -1686,10 +1686,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             txtTENPO_KAI_4.Text = Format(0, "###,###,##0")
-            mdc会員数データ = mdc会員数データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             txtTENPO_KAI_4.Text = Format(dr("M_KYAKU_4"), "###,###,##0")
-            mdc会員数データ = mdc会員数データ + CDec(dr("M_KYAKU_4"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_4"))
         End If
 
 
@@ -1698,10 +1698,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             txtTENPO_KAI_3.Text = Format(0, "###,###,##0")
-            mdc会員数データ = mdc会員数データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             txtTENPO_KAI_3.Text = Format(dr("M_KYAKU_3"), "###,###,##0")
-            mdc会員数データ = mdc会員数データ + CDec(dr("M_KYAKU_3"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_3"))
         End If
 
 
@@ -1710,10 +1710,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             txtTENPO_KAI_2.Text = Format(0, "###,###,##0")
-            mdc会員数データ = mdc会員数データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             txtTENPO_KAI_2.Text = Format(dr("M_KYAKU_2"), "###,###,##0")
-            mdc会員数データ = mdc会員数データ + CDec(dr("M_KYAKU_2"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_2"))
         End If
 
         keyValue(0) = CInt(Me.Fields("TENPO_KEY").Value)
@@ -1721,10 +1721,10 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             txtTENPO_KAI_1.Text = Format(0, "###,###,##0")
-            mdc会員数データ = mdc会員数データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             txtTENPO_KAI_1.Text = Format(dr("M_KYAKU_1"), "###,###,##0")
-            mdc会員数データ = mdc会員数データ + CDec(dr("M_KYAKU_1"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU_1"))
         End If
 
         keyValue(0) = CInt(Me.Fields("TENPO_KEY").Value)
@@ -1732,17 +1732,17 @@ Public Class RptMT1052_Out
         dr = gdtbKyaku.Rows.Find(keyValue)
         If dr Is Nothing Then
             txtTENPO_KAI.Text = Format(0, "###,###,##0")
-            mdc会員数データ = mdc会員数データ + 0
+            mdc来店回数データ = mdc来店回数データ + 0
         Else
             txtTENPO_KAI.Text = Format(dr("M_KYAKU"), "###,###,##0")
-            mdc会員数データ = mdc会員数データ + CDec(dr("M_KYAKU"))
+            mdc来店回数データ = mdc来店回数データ + CDec(dr("M_KYAKU"))
         End If
 
         ' The footer sum adds the same twelve M_KYAKU values printed above, so it always agrees
         ' with the month boxes. Missing rows count as 0.
-        Me.txtTENPO_KAI_SUM.Text = Format(mdc会員数データ, "###,###,##0")
+        Me.txtTENPO_KAI_SUM.Text = Format(mdc来店回数データ, "###,###,##0")
         '--------------------------------------------------------------------------------------------------------------
-        i = 0
+        mintDetailRow = 0
     End Sub
 
 

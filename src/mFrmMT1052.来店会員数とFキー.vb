@@ -361,9 +361,9 @@ Partial Public Class mFrmMT1052
                                 End If
                             End With
                             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
-                            ' The PDF report is only shown when subPDFFile_Out returns 0. Any
+                            ' The PDF report is only shown when fncPDFFile_Out returns 0. Any
                             ' other value skips the output.
-                            lngRtn = subPDFFile_Out()
+                            lngRtn = fncPDFFile_Out()
                             If lngRtn = 0 Then
                                 gintPrintType = 3                      '帳票タイプ
                                 frmRptPrint.ShowDialog()               ' レポート出力 PDF

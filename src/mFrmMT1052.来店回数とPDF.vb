@@ -291,7 +291,7 @@ Partial Public Class mFrmMT1052
     ''' Returns the write status: 0 written, 1 overwrite chosen, 2 no path, anything else an error.
     ''' Each case shows its message in panel 5.
     ''' </summary>
-    Private Function subPDFFile_Out() As Integer
+    Private Function fncPDFFile_Out() As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(gHeaderTitle, "　", "") & "ＰＤＦ書出し"
         gobjCommDB.mstrCSV_Write_Path = gstrIniPDF_PATH

@@ -10,7 +10,7 @@ Public Class mFrmRptPrint
 
     Public Delegate Sub CreatereportDelegate()
 
-    Private Sub mFrmRptPrint_get_Load(ByVal sender As System.Object, _
+    Private Sub mFrmRptPrint_Load(ByVal sender As System.Object, _
                                   ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' The system date and document number are fetched before any output, so every log line
@@ -18,10 +18,10 @@ Public Class mFrmRptPrint
         gobjCommDB.pfcGetSysdate()
         gobjCommDB.pfcGetRrinrSEQ_999()
 
-        ' Used only on a named-printer match. If gHandle is not a Label in this process, Form is
-        ' Nothing and setting its Text throws.
-        Dim Form As Label = CType(Control.FromHandle(gHandle), Label)
-        Dim recieve As String
+        ' Used only on a named-printer match. If gHandle is not a Label in this process, lblPrinter
+        ' is Nothing and setting its Text throws.
+        Dim lblPrinter As Label = CType(Control.FromHandle(gHandle), Label)
+        Dim strPrinter As String
 
         Select Case gintPrintType
             Case 1
@@ -39,7 +39,7 @@ Public Class mFrmRptPrint
             Case 2
 
                 Dim objrpt As New RptMT1052_Out
-                Dim jugin As Boolean = False
+                Dim blnPrinted As Boolean = False
                 Viewer1.Document = objrpt.Document
                 gstrIniプリンター = gstrPrinterNm
 
@@ -51,19 +51,19 @@ Public Class mFrmRptPrint
 
                     ' The name must match an installed printer exactly. The printer is set before
                     ' Run and Print.
-                    For Each recieve In System.Drawing.Printing.PrinterSettings.InstalledPrinters
-                        If recieve = gstrIniプリンター Then
+                    For Each strPrinter In System.Drawing.Printing.PrinterSettings.InstalledPrinters
+                        If strPrinter = gstrIniプリンター Then
                             objrpt.Document.Printer.PrinterName = gstrIniプリンター
                             objrpt.Run(False)
                             objrpt.Document.Print(False, False, False)
-                            jugin = True
-                            Form.Text = "印字：" & gstrPrinterNm
+                            blnPrinted = True
+                            lblPrinter.Text = "印字：" & gstrPrinterNm
                             Exit For
                         End If
                     Next
 
                     ' With no match, falls back to the print dialog.
-                    If jugin = False Then
+                    If blnPrinted = False Then
                         objrpt.Run(False)
                         objrpt.Document.Print(True, True, False)
                     End If
@@ -106,7 +106,7 @@ Public Class mFrmRptPrint
 
     End Sub
 
-    Private Sub rptmFrmRptPrint_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub mFrmRptPrint_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
 
         With Me
             .StartPosition = FormStartPosition.CenterScreen
@@ -157,7 +157,7 @@ Public Class mFrmRptPrint
 
     End Sub
 
-    Private Sub virPrtViewer_ToolClick(ByVal sender As Object, ByVal e As DataDynamics.ActiveReports.Toolbar.ToolClickEventArgs) Handles Viewer1.ToolClick
+    Private Sub Viewer1_ToolClick(ByVal sender As Object, ByVal e As DataDynamics.ActiveReports.Toolbar.ToolClickEventArgs) Handles Viewer1.ToolClick
 
         If e.Tool.Id = 333 Then
             Call subPRINT_Go()
