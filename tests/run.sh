@@ -24,9 +24,16 @@ if ! pgrep -f "Xvfb $DISPLAY" >/dev/null; then
 fi
 mkdir -p /tmp/MT1052/CSV /tmp/MT1052/PDF /tmp/MT1052/LOG
 dotnet build tests/MT1052.Tests.vbproj -c Release -o tests/bin/out -nologo -v q
+# A run that was killed midway may have left its changed settings behind.
+cp src/INI/Setting.xml tests/bin/out/INI/Setting.xml
 cd tests/bin/out
+rm -f results.xml
 rc=0
-LANG=ja_JP.UTF-8 MONO_IOMAP=all mono xunit.console.exe MT1052.Tests.dll -noshadow -xml results.xml -parallel none || rc=$?
+# In a separate AppDomain under Mono the tests now and then crashed in libgdiplus (a double free when a
+# font was finalized) or hung once the domain was unloaded; -noappdomain runs them in the runner's own
+# domain. timeout bounds a run that hangs all the same.
+LANG=ja_JP.UTF-8 MONO_IOMAP=all timeout -k 10 900 mono xunit.console.exe MT1052.Tests.dll -noshadow -noappdomain -xml results.xml -parallel none || rc=$?
+[ -f results.xml ] || { echo "the tests ended without results (exit $rc)"; exit 1; }
 python3 - <<'PY'
 import xml.etree.ElementTree as E
 a = E.parse('results.xml').getroot().find('assembly')
